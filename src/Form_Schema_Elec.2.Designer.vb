@@ -1,0 +1,63 @@
+Partial Class Form_Schema_Elec
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SaveFileDialog_DWG As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OpenFileDialog_Excel As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SaveFileDialog_Excel As System.Windows.Forms.SaveFileDialog
+    Private WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ContextMenuStrip_nomenclature As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents AfficherBlocToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SupprimerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageList_Applications As System.Windows.Forms.ImageList
+    Friend WithEvents OpenFileDialog_DWG As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Private WithEvents panel1 As System.Windows.Forms.Panel
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TabControl_Schema As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage_Cartouche As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_Reperer As System.Windows.Forms.TabPage
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents CheckBox6 As System.Windows.Forms.CheckBox
+    Friend WithEvents TextBox_numero_affaire As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_nom_client As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_service_client As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_titre_affaire As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_ss_titre_affaire As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_titre_plan As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_ss_titre_plan As System.Windows.Forms.TextBox
+    Friend WithEvents TextBox_numero_plan As System.Windows.Forms.TextBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox11 As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBox_Folio_Contacteur As System.Windows.Forms.CheckBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents CheckBox_Folio_Telerupt As System.Windows.Forms.CheckBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Button_Valider_reperer As System.Windows.Forms.Button
+    Friend WithEvents Button_cocher As System.Windows.Forms.Button
+    Friend WithEvents CheckBox_reperer_bobine_mx As System.Windows.Forms.CheckBox
+    Friend WithEvents Button_decocher As System.Windows.Forms.Button
+    Friend WithEvents CheckBox_folio_protection As System.Windows.Forms.CheckBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents RadioButton_lettre_Prot As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_numero_Prot As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_lettre_contacteur As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_numero_contacteur As System.Windows.Forms.RadioButton
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents RadioButton_lettre_tel As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButton_numero_tel As System.Windows.Forms.RadioButton
+    Friend WithEvents CheckBox_folio As System.Windows.Forms.CheckBox
+    Friend WithEvents Label_exemple_contacteur As System.Windows.Forms.Label
+    Friend WithEvents TextBox_texte_contacteur As System.Windows.Forms.TextBox
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form_Schema_Elec
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents EnregistrerSousToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImpressionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents QuitterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton_close_dwg As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LangueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip_Présentations As StatusStrip
+    Public WithEvents ToolStripProgressBar_DWG As ToolStripProgressBar
+    Friend WithEvents ToolStripStatusLabel_En_cours As ToolStripStatusLabel
+    Friend WithEvents TabPage_Aide As TabPage
+    Friend WithEvents Label_mon_compte As Label
+    Friend WithEvents LinkLabel_Creation_compte_utilisateur As LinkLabel
+    Friend WithEvents Button_copier As Button
+    Friend WithEvents Label_Texte_Mail As Label
+    Friend WithEvents Label_Clé_logiciel As Label
+    Friend WithEvents Label_version_logiciel As Label
+    Friend WithEvents Label_Connexion_Logiciel As Label
+    Friend WithEvents ToolStripComboBox_Liste_presentation As ToolStripComboBox
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents ToolStripMenuItem_opendwg As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents CopierJeuDeBarreToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CollerJeuDeBarreToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip_Indice As ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As ToolStripMenuItem
+    Friend WithEvents CheckBox_nombre_folio As CheckBox
+    Friend WithEvents Timer_USB As Timer
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_Inserer_des_départs_types As ToolStripMenuItem
+    Friend WithEvents CheckBox_Bornes_Type_2 As CheckBox
+    Friend WithEvents Button3 As Button
+    Friend WithEvents Label37 As Label
+    Friend WithEvents ToolStripMenuItem_Descrption_Type_Verif As ToolStripMenuItem
+    Friend WithEvents ToolStripButton2 As ToolStripButton
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents TreeView_Folio As TreeView
+    Friend WithEvents BottomToolStripPanel As ToolStripPanel
+    Friend WithEvents TopToolStripPanel As ToolStripPanel
+    Friend WithEvents RightToolStripPanel As ToolStripPanel
+    Friend WithEvents LeftToolStripPanel As ToolStripPanel
+    Friend WithEvents ContentPanel As ToolStripContentPanel
+    Friend WithEvents CheckBox_MAJ_Sommaire As CheckBox
+    Friend WithEvents Button15 As Button
+    Friend WithEvents Button14 As Button
+    Friend WithEvents Button13 As Button
+    Friend WithEvents Button12 As Button
+    Friend WithEvents Button11 As Button
+    Friend WithEvents Button10 As Button
+    Friend WithEvents Button9 As Button
+End Class

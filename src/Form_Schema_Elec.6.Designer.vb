@@ -1,0 +1,63 @@
+Partial Class Form_Schema_Elec
+
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Label500 As System.Windows.Forms.Label
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents Label70 As System.Windows.Forms.Label
+    Friend WithEvents Button16 As System.Windows.Forms.Button
+    Friend WithEvents Label_500 As System.Windows.Forms.Label
+    Friend WithEvents Button_valider_maj_icc As System.Windows.Forms.Button
+    Friend WithEvents ContextMenuStrip_treeview As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents RenomerLeFolioToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckBox_MAJ_Nom_folio As CheckBox
+    Friend WithEvents ToolStripSeparator13 As ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton4 As ToolStripDropDownButton
+    Friend WithEvents InsérerUnFolioCarnetDeCâbleToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents InsérerUnFolioSommaire0À50ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents InsérerUnFolioSommaire50À100ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CheckBox_MAJ_Carnet_cables As CheckBox
+    Friend WithEvents Button_verif_NC As Button
+    Friend WithEvents Label_100 As Label
+    Friend WithEvents CheckBox_last_indice_folio As CheckBox
+    Friend WithEvents ToolStripSeparator15 As ToolStripSeparator
+    Friend WithEvents OutilsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ImprimerPlusieursSchémasToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
+    Friend WithEvents ToolStripButton_supprimer_folio As ToolStripButton
+    Friend WithEvents UnifilaireOuMultifilaireToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_cable_depuis_excel As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As ToolStripSeparator
+    Friend WithEvents ToolStripDropDownButton5 As ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem_carnet_exporter_excel As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem_carnet_importer_excel As ToolStripMenuItem
+    Friend WithEvents SaveFileDialog_Excel_XLSX As SaveFileDialog
+    Friend WithEvents OpenFileDialog_Excel_XLSX As OpenFileDialog
+    Friend WithEvents HANDLE_DEPART As DataGridViewTextBoxColumn
+    Friend WithEvents HANDLE_PROTECTION As DataGridViewTextBoxColumn
+    Friend WithEvents HANDLE_ACCESSOIRE_PROTECTION As DataGridViewTextBoxColumn
+    Friend WithEvents HANDLE_APRES_PROT As DataGridViewTextBoxColumn
+    Friend WithEvents HANDLE_RACCORDEMENT As DataGridViewTextBoxColumn
+    Friend WithEvents HANDLE_AMONT_RAC As DataGridViewTextBoxColumn
+    Friend WithEvents NOM_DEPART As DataGridViewTextBoxColumn
+    Friend WithEvents DESCRIPTION As DataGridViewTextBoxColumn
+    Friend WithEvents TYPE_CABLE As DataGridViewComboBoxColumn
+    Friend WithEvents CABLE As DataGridViewTextBoxColumn
+    Friend WithEvents PUISSANCE As DataGridViewTextBoxColumn
+    Friend WithEvents LONGUEUR As DataGridViewTextBoxColumn
+    Friend WithEvents COMMENTAIRE As DataGridViewTextBoxColumn
+    Friend WithEvents TYPE_PROTECTION As DataGridViewComboBoxColumn
+    Friend WithEvents PROTECTION As DataGridViewComboBoxColumn
+    Friend WithEvents REPERE As DataGridViewTextBoxColumn
+    Friend WithEvents INTENSITE As DataGridViewTextBoxColumn
+    Friend WithEvents DIFFERENTIEL As DataGridViewTextBoxColumn
+    Friend WithEvents TYPE As DataGridViewTextBoxColumn
+    Friend WithEvents AMONT_RAC As DataGridViewComboBoxColumn
+    Friend WithEvents APRES_PROT As DataGridViewComboBoxColumn
+    Friend WithEvents REPERE_APRES_PROT As DataGridViewTextBoxColumn
+End Class
