@@ -135,7 +135,7 @@ Partial Public Class Form_Schema_Elec
 
         ' Clicks are ignored entirely while the "other model" option is selected in the settings
         ' form.
-        If Form_Schema_Elec.My_Form_Parametre.RadioButton_Autre_model.Checked = False Then
+        If My_Form_Parametre.RadioButton_Autre_model.Checked = False Then
             If e.RowIndex >= 0 Then
 
                 Dim Str_Champ_name As String

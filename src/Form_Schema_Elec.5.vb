@@ -24,6 +24,8 @@ Partial Public Class Form_Schema_Elec
 
     Public Sub New()
         InitializeComponent()
+        ' Mono reads the root node from the resources without its Name, which the folio code uses.
+        TreeView_Folio.Nodes(0).Name = "Noeud_Folios"
     End Sub
 
     Private Sub ToolStripTextBox_Nbre_folio_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox_Nbre_folio.KeyPress

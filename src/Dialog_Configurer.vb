@@ -1,0 +1,3 @@
+Public Class Dialog_Configurer
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Form_Connexion
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Form_Licence
+    Inherits Form
+End Class
