@@ -62,7 +62,7 @@ Public Class Class_Outils_Schema
                 Using db2 = New Database(False, False)
 
                     'Read the DWG file.
-                    db.ReadDwgFile(saveFileDialg.FileName, System.IO.FileShare.ReadWrite, False, Nothing)
+                    db2.ReadDwgFile(saveFileDialg.FileName, System.IO.FileShare.ReadWrite, False, Nothing)
                     If formCarnetCable.OpenFileDialog_DWG.FileName <> "" Then
                         If formCarnetCable.str_Nom_bloc <> "" Then
                             'Import du bloc de la société dans le dwg
@@ -89,7 +89,7 @@ Public Class Class_Outils_Schema
 
                                     ' X is the grid row index times 100, so skipped rows leave
                                     ' 100-unit gaps. For example, row 3 goes to X = 300.
-                                    myTr.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, i * 100, 0, Nothing, Nothing)
+                                    myTr.Insertion_Bloc_Model_Space(db2, Str_Nom_bloc, i * 100, 0, Nothing, Nothing)
                                 End Using
                                 index = index + 1
                             End If
@@ -97,7 +97,7 @@ Public Class Class_Outils_Schema
                     Next
 
                     'save database dwg sortie carnet cable
-                    db.Save()
+                    db2.Save()
                 End Using
 
             End If

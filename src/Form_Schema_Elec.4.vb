@@ -492,10 +492,10 @@ Partial Public Class Form_Schema_Elec
         End If
     End Sub
 
-    Private Sub Button_creation_repere_cable_dwg_Click(sender As Object, e As EventArgs)
+    Private Sub Button_creation_repere_cable_dwg_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Active_Progress_bar()
         Using Class_Outils_Schema As New Class_Outils_Schema
-
+            Class_Outils_Schema.Création_dwg_carnet_cable(db, DataGridView_Départs)
         End Using
 
         Arret_Progress_bar()

@@ -23,9 +23,13 @@ Public Module Outils_Tests
         End Try
     End Function
 
-    ''' <summary>Reads a field of the object by name, whatever its access.</summary>
+    ''' <summary>Reads a field of the object by name, whatever its access, its own class's or a base class's.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
-        Return Objet.GetType.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
+        Dim Type_objet As Type = Objet.GetType
+        While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
+            Type_objet = Type_objet.BaseType
+        End While
+        Return Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
     End Function
 
     ''' <summary>Calls an event handler of the main window with empty arguments.</summary>
@@ -69,6 +73,7 @@ Public Module Outils_Tests
         Next
         If Modale Is Nothing OrElse Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
         Fenetre_traitee = Modale
+        AddHandler Modale.VisibleChanged, AddressOf Fenetre_cachee
         Dim Reponse = Reponses.Dequeue()
         If TypeOf Reponse Is Action(Of Form) Then
             DirectCast(Reponse, Action(Of Form))(Modale)
@@ -99,6 +104,14 @@ Public Module Outils_Tests
             End If
         Next
         Modale.DialogResult = If(Texte = "Cancel", DialogResult.Cancel, DialogResult.OK)
+    End Sub
+
+    ''' <summary>A dialog component shows the same window each time: once hidden, it may be answered again.</summary>
+    Private Sub Fenetre_cachee(sender As Object, e As EventArgs)
+        If Not DirectCast(sender, Form).Visible Then
+            RemoveHandler DirectCast(sender, Form).VisibleChanged, AddressOf Fenetre_cachee
+            If sender Is Fenetre_traitee Then Fenetre_traitee = Nothing
+        End If
     End Sub
 
     Private Sub Chercher(Parent As Control, Boutons As List(Of Button), Zones As List(Of TextBox))
