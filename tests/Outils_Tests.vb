@@ -85,6 +85,12 @@ Public Module Outils_Tests
             If Texte = "Cancel" Then
                 Modale.DialogResult = DialogResult.Cancel
             Else
+                ' The dialog opens in the folder it showed last, in any run, which may be gone: it is
+                ' taken to the folder of the (first) file answered.
+                Dim Str_fichier As String = Texte.Split(""""c).FirstOrDefault(Function(t) t.Trim <> "")
+                If Path.IsPathRooted(Str_fichier) AndAlso Directory.Exists(Path.GetDirectoryName(Str_fichier)) Then
+                    GetType(FileDialog).GetMethod("SetFileAndDirectory", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Dialogue, {Str_fichier})
+                End If
                 DirectCast(Champ(Dialogue, "fileNameComboBox"), ComboBox).Text = Texte
                 DirectCast(Champ(Dialogue, "openSaveButton"), Button).PerformClick()
             End If
