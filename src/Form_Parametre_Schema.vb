@@ -1,34 +1,82 @@
+Imports System.Globalization
+
+''' <summary>
+''' The schematic settings. One instance lives as long as the main form (My_Form_Parametre) and
+''' the other classes read their settings from its controls; it hides instead of closing. Other
+''' instances, never shown, only lend their empty DataGridView_Cartouche as a scratch table, so
+''' the constructor reads nothing. Each setting control names its key of the section
+''' SHEMA-ELEC-PARAMETRES of the settings file in its Tag.
+''' </summary>
 Public Class Form_Parametre_Schema
-    Inherits Form
 
-    Friend WithEvents RadioButton_Autre_model As New RadioButton
-    Friend WithEvents DataGridView_Cartouche As New DataGridView
-    Friend WithEvents TextBox_My_Bloc_Cable As New TextBox
-    Friend WithEvents TextBox_My_Att_Repere As New TextBox
-    Friend WithEvents TextBox_My_Att_Description_1 As New TextBox
-    Friend WithEvents TextBox_My_Att_Description_2 As New TextBox
-    Friend WithEvents TextBox_My_Att_Description_3 As New TextBox
-    Friend WithEvents TextBox_My_Att_Reference_1 As New TextBox
-    Friend WithEvents TextBox_My_Att_Reference_2 As New TextBox
-    Friend WithEvents TextBox_My_Att_Reference_3 As New TextBox
-    Friend WithEvents TextBox_My_Att_Type_cable As New TextBox
-    Friend WithEvents TextBox_My_Att_Cable As New TextBox
-    Friend WithEvents TextBox_My_Att_Long As New TextBox
-    Friend WithEvents TextBox_My_Att_Puiss As New TextBox
-    Friend WithEvents TextBox_My_Att_Prot As New TextBox
-    Friend WithEvents TextBox_My_Att_Calibre As New TextBox
-    Friend WithEvents TextBox_My_Att_Commentaire_1 As New TextBox
-    Friend WithEvents TextBox_My_Att_Commentaire_2 As New TextBox
-    Friend WithEvents TextBox_My_Att_Commentaire_3 As New TextBox
-    Friend WithEvents TextBox_Nom_folio_client As New TextBox
-    Friend WithEvents CheckBox_Separer_borne_par_mise_a_la_linge As New CheckBox
-    Friend WithEvents CheckBox_Supprimer_espace_borne As New CheckBox
-    Friend WithEvents CheckBox_PDG_Portrait As New CheckBox
-    Friend WithEvents NumericUpDown_debut_Reperage As New NumericUpDown
-    Friend WithEvents NumericUpDown_Position_Y_JDB As New NumericUpDown
-    Friend WithEvents NumericUpDown_Pourcentage_Fenetres As New NumericUpDown
+    Private Const Str_Section As String = "SHEMA-ELEC-PARAMETRES"
 
+    ''' <summary>Loads the stored settings into the controls; a check box or a number with no stored value keeps its own.</summary>
     Public Sub Intialiser_informations()
-        Throw New NotImplementedException()
+        Dim My_Fichier_Ini As New Class_Fichier_Ini
+        For Each Controle As Control In Controles_Parametres(Me)
+            Dim Str_Valeur As String = My_Fichier_Ini.Function_Read_Valeur_Fichier_INI_XML(Str_Section, Controle.Tag)
+            If TypeOf Controle Is TextBox Then
+                Controle.Text = Str_Valeur
+            ElseIf Str_Valeur = "" Then
+            ElseIf TypeOf Controle Is NumericUpDown Then
+                DirectCast(Controle, NumericUpDown).Value = Decimal.Parse(Str_Valeur, CultureInfo.InvariantCulture)
+            ElseIf TypeOf Controle Is CheckBox Then
+                DirectCast(Controle, CheckBox).Checked = (Str_Valeur = "1")
+            ElseIf TypeOf Controle Is RadioButton Then
+                DirectCast(Controle, RadioButton).Checked = (Str_Valeur = "1")
+            End If
+        Next
+        ' Only the other-model choice is stored; its partner is the standard model.
+        RadioButton_Model_DRANERO.Checked = Not RadioButton_Autre_model.Checked
     End Sub
+
+    Private Sub Enregistrer_informations()
+        Dim My_Fichier_Ini As New Class_Fichier_Ini
+        For Each Controle As Control In Controles_Parametres(Me)
+            Dim Str_Valeur As String = Controle.Text
+            If TypeOf Controle Is NumericUpDown Then
+                Str_Valeur = DirectCast(Controle, NumericUpDown).Value.ToString(CultureInfo.InvariantCulture)
+            ElseIf TypeOf Controle Is CheckBox Then
+                Str_Valeur = If(DirectCast(Controle, CheckBox).Checked, "1", "0")
+            ElseIf TypeOf Controle Is RadioButton Then
+                Str_Valeur = If(DirectCast(Controle, RadioButton).Checked, "1", "0")
+            End If
+            My_Fichier_Ini.Function_Write_Valeur_Fichier_INI_XML(Str_Section, Controle.Tag, Str_Valeur)
+        Next
+    End Sub
+
+    ''' <summary>The controls holding a setting: those whose Tag names a key.</summary>
+    Private Function Controles_Parametres(Parent As Control) As List(Of Control)
+        Dim Liste As New List(Of Control)
+        For Each Controle As Control In Parent.Controls
+            If TypeOf Controle.Tag Is String Then Liste.Add(Controle)
+            Liste.AddRange(Controles_Parametres(Controle))
+        Next
+        Return Liste
+    End Function
+
+    Private Sub Form_Parametre_Schema_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Intialiser_informations()
+    End Sub
+
+    Private Sub Button_OK_Click(sender As Object, e As EventArgs) Handles Button_OK.Click
+        Enregistrer_informations()
+        Me.Hide()
+    End Sub
+
+    Private Sub Button_Annuler_Click(sender As Object, e As EventArgs) Handles Button_Annuler.Click
+        Intialiser_informations()
+        Me.Hide()
+    End Sub
+
+    Private Sub Form_Parametre_Schema_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' The main form and the other classes keep reading this instance, so closing it only hides it.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Intialiser_informations()
+            Me.Hide()
+        End If
+    End Sub
+
 End Class

@@ -201,6 +201,7 @@ Partial Public Class Form_Schema_Elec
                 My_Logiciel_DRANERO_Brasanix.Fichier_Install_modification_fichier_ok()
             Else
                 Me.Close()
+                Exit Sub
             End If
 
             My_ficher_ini.Verification_Fichier_INI()
@@ -235,6 +236,8 @@ Partial Public Class Form_Schema_Elec
             services = New Teigha.Runtime.Services
 
             Logiciel_configuration_first_utilisation()
+            ' A refused licence agreement has already closed the form.
+            If Me.IsDisposed Then Exit Sub
             Version_Logiciel()
 
             Dim Form_Conexion As Form_Connexion = New Form_Connexion()

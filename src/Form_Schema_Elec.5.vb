@@ -317,6 +317,11 @@ Partial Public Class Form_Schema_Elec
 
     End Sub
 
+    Private Sub Timer_USB_Tick(sender As Object, e As EventArgs) Handles Timer_USB.Tick
+        ' Started after the login when the licence comes from a USB key: the licence is checked again.
+        Function_verification_connexion()
+    End Sub
+
     Private Sub Function_verification_connexion()
         ' ' ' GESTION DE LA LICENCE DE L'ENTREPRISE
         '         ' Verification des droit d'utilisation :
