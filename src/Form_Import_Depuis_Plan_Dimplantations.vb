@@ -59,12 +59,15 @@ Public Class Form_Import_Depuis_Plan_Dimplantations
         Return True
     End Function
 
-    ''' <summary>The column of the list that a cable-label attribute fills, "" for the others.</summary>
+    ''' <summary>
+    ''' The column of the list that a cable-label attribute fills, "" for the others. The tags are
+    ''' those of the départ block.
+    ''' </summary>
     Private Function Colonne_attribut(Str_Tag As String) As String
         Select Case Str_Tag
-            Case "REPERE" : Return "Column_Reperer"
-            Case "SECTION" : Return "Column_Section"
-            Case "TYPE" : Return "Column_Type"
+            Case "NOM_DEPART" : Return "Column_Reperer"
+            Case "CABLE" : Return "Column_Section"
+            Case "TYPE_CABLE" : Return "Column_Type"
             Case "DESCRIPTION" : Return "Column_Description"
             Case "PUISSANCE" : Return "Column_Puissance"
             Case "LONGUEUR" : Return "Column_Longueur"

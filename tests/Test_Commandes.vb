@@ -27,13 +27,13 @@ Public Class Test_Commandes
     Private Function Plan_d_implantations() As String
         Dim Str_Path As String = Fichier_test("Plan.dwg")
         Dim Repere = Function(Str_repere As String, Str_section As String, Str_commentaire As String, X As Integer) _
-            String.Format("<BlockReference name=""REPERE_CABLE"" x=""{0}"" y=""0""><Attribute tag=""REPERE"" text=""{1}"" /><Attribute tag=""SECTION"" text=""{2}"" />" &
-                          "<Attribute tag=""TYPE"" text=""U-1000 R2V"" /><Attribute tag=""DESCRIPTION"" text=""Prises {1}"" /><Attribute tag=""PUISSANCE"" text=""2 kW"" />" &
+            String.Format("<BlockReference name=""REPERE_CABLE"" x=""{0}"" y=""0""><Attribute tag=""NOM_DEPART"" text=""{1}"" /><Attribute tag=""CABLE"" text=""{2}"" />" &
+                          "<Attribute tag=""TYPE_CABLE"" text=""U-1000 R2V"" /><Attribute tag=""DESCRIPTION"" text=""Prises {1}"" /><Attribute tag=""PUISSANCE"" text=""2 kW"" />" &
                           "<Attribute tag=""LONGUEUR"" text=""25"" /><Attribute tag=""COMMENTAIRE"" text=""{3}"" /></BlockReference>", X, Str_repere, Str_section, Str_commentaire)
         File.WriteAllText(Str_Path,
             "<Drawing version=""1""><Blocks><Block name=""*Model_Space"">" &
             Repere("C1", "3G2.5", "mono", 0) & Repere("C2", "5G6", "tetra", 100) & Repere("C3", "3G1.5", "", 200) &
-            "<BlockReference name=""AUTRE"" x=""300"" y=""0""><Attribute tag=""REPERE"" text=""X9"" /></BlockReference>" &
+            "<BlockReference name=""AUTRE"" x=""300"" y=""0""><Attribute tag=""NOM_DEPART"" text=""X9"" /></BlockReference>" &
             "</Block><Block name=""REPERE_CABLE"" /><Block name=""AUTRE"" /></Blocks>" &
             "<Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
         Return Str_Path

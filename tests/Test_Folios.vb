@@ -20,7 +20,7 @@ Friend Module Schemas_Tests
 
     ''' <summary>
     ''' Writes a schematic of Int_folios folios (frame, legend and nine départs each, 3370 apart,
-    ''' as the program lays them out) with the block definitions that the folio commands insert.
+    ''' as the program lays them out). The other sheet blocks come from the shipped library.
     ''' </summary>
     Function Schema(Int_folios As Integer) As String
         Dim Str_Path As String = Fichier_test("Schema.dwg")
@@ -37,11 +37,8 @@ Friend Module Schemas_Tests
             "<Drawing version=""1""><Blocks>" &
             "<Block name=""*Model_Space"">" & Modele.ToString & "</Block>" &
             "<Block name=""FDP_FOLIO"" maxX=""2970"" maxY=""2100""><AttributeDefinition tag=""FOLIO"" text="""" /><AttributeDefinition tag=""NOMFOLIO"" text="""" /></Block>" &
-            "<Block name=""FDP_PDG"" maxX=""2970"" maxY=""2100""><AttributeDefinition tag=""FOLIO"" text="""" /></Block>" &
             "<Block name=""ELEM_DEPART_LEGENDE"" maxX=""297"" maxY=""100"" />" &
             "<Block name=""ELEM_DEPART"" maxX=""297"" maxY=""100""><AttributeDefinition tag=""NOM_DEPART"" text="""" /></Block>" &
-            "<Block name=""DRANERO_SOMMAIRE"" maxX=""2970"" maxY=""2100"" />" &
-            "<Block name=""DRANERO_CARNET_CABLES"" maxX=""2970"" maxY=""2100"" />" &
             "</Blocks><Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
         Return Str_Path
     End Function
