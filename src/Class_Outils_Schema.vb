@@ -103,7 +103,7 @@ Public Class Class_Outils_Schema
             End If
         End If
     End Sub
-    Private Sub Importatiion_BLoc(ByVal db As Database, str_adresse_dwg As String, ByVal Str_nom_bloc As String)
+    Public Sub Importatiion_BLoc(ByVal db As Database, str_adresse_dwg As String, ByVal Str_nom_bloc As String)
         Dim my_DRANEROCad_Application As New Class_Logiciel_DRANERO_Brasanix
         '==============Importation bloc social<<<=============
         Using db2 = New Database(False, False)

@@ -63,17 +63,46 @@ Partial Public Class Form_Schema_Elec
         End If
     End Sub
 
-    ''' <summary>
-    ''' The button in front of the count box and the add button both add that many folios; an
-    ''' empty box or 0 adds one.
-    ''' </summary>
-    Private Sub Nouveau_FOLIO_ToolStripButton_Ajouter_Click(sender As Object, e As EventArgs) Handles Nouveau_FOLIO_ToolStripButton_Ajouter.Click, ToolStripButton2.Click
+    ''' <summary>Adds as many folios as the count box says; an empty box or 0 adds one.</summary>
+    Private Sub Nouveau_FOLIO_ToolStripButton_Ajouter_Click(sender As Object, e As EventArgs) Handles Nouveau_FOLIO_ToolStripButton_Ajouter.Click
         Ajout_folios(Class_Outils_Schema.Type_element_a_reperer.Folios, Math.Max(1, CInt(Val(ToolStripTextBox_Nbre_folio.Text))))
     End Sub
 
-    ''' <summary>The first button of the folio toolbar inserts the cover page, a sheet of its own.</summary>
-    Private Sub ToolStripButton_Inserer_dwg_Click(sender As Object, e As EventArgs) Handles ToolStripButton_Inserer_dwg.Click
+    ''' <summary>The cover page, a sheet of its own after the last one.</summary>
+    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
         Ajout_folios(Class_Outils_Schema.Type_element_a_reperer.PDG, 1)
+    End Sub
+
+    ''' <summary>
+    ''' Puts a block of another drawing after the last sheet: the block named (the file's name is
+    ''' offered) is read from that drawing, replacing a definition of the same name, as the
+    ''' company's own block of the cable labels is.
+    ''' </summary>
+    Private Sub ToolStripButton_Inserer_dwg_Click(sender As Object, e As EventArgs) Handles ToolStripButton_Inserer_dwg.Click
+        If bool_open_dwg = True Then
+            Dim OpenFileDialog_Inserer As New OpenFileDialog
+            OpenFileDialog_Inserer.Filter = My.Resources.Fichiers_DWG_dwg_dwg
+            If OpenFileDialog_Inserer.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                Dim Str_Nom_bloc As String = InputBox("Nom du bloc à insérer :", "DRANERO-BrasaNix - Insérer un DWG", Path.GetFileNameWithoutExtension(OpenFileDialog_Inserer.FileName))
+                If Str_Nom_bloc <> "" Then
+                    Active_Progress_bar()
+                    Try
+                        Using Class_outil_schema As New Class_Outils_Schema
+                            Class_outil_schema.Importatiion_BLoc(db, OpenFileDialog_Inserer.FileName, Str_Nom_bloc)
+                        End Using
+                        Using Class_BD_Schema As New Class_BD_Schema
+                            Using Class_Insertion As New Class_Insertion_Modification_Schema
+                                Class_Insertion.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, Class_BD_Schema.Point_3D_Insertion_Nouveau_Folio(db))
+                            End Using
+                        End Using
+                        Mise_a_jour_folios_et_departs()
+                    Catch ex As Teigha.Runtime.Exception
+                        MsgBox(My.Resources.Erreur & ex.Message, MsgBoxStyle.Critical, "DRANERO-BrasaNix")
+                    End Try
+                    Arret_Progress_bar()
+                End If
+            End If
+        End If
     End Sub
 
     Private Sub InsérerUnFolioSommaire0À50ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles InsérerUnFolioSommaire0À50ToolStripMenuItem.Click

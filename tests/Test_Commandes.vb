@@ -212,7 +212,7 @@ Public Class Test_Commandes
     '================================ J23 =================================
 
     <Test>
-    Public Sub Ouvrir_depuis_la_vue_puis_page_de_garde_et_un_folio()
+    Public Sub Ouvrir_depuis_la_vue_puis_page_de_garde_et_bloc_d_un_dwg()
         Dim Str_Schema As String = Schema(1)
         Fenetre.Bool_modification_du_dwg = False
         Repondre(Str_Schema)
@@ -221,17 +221,26 @@ Public Class Test_Commandes
         Assert.AreEqual(Str_Schema, Dessin.Filename)
         Assert.AreEqual(1, Noeuds_folios.Count)
 
-        ' The first button of the folio toolbar: a cover page after the last sheet.
-        Cliquer("ToolStripButton_Inserer_dwg_Click")
+        ' The cover page, after the last sheet, its frame taken from the library.
+        Cliquer("ToolStripButton2_Click")
         Assert.AreEqual(3370.0, Blocs(Dessin, "FDP_PDG").Single.Position.X)
         Assert.AreEqual(9, Blocs(Dessin, "ELEM_DEPART").Count)
         Assert.AreEqual("Folio 000 - Page de garde", Noeuds_folios(1).Text)
 
-        ' The button in front of the count box, the box left empty: one folio.
-        Fenetre.ToolStripTextBox_Nbre_folio.Text = ""
-        Appeler(Fenetre, "Nouveau_FOLIO_ToolStripButton_Ajouter_Click", Fenetre.ToolStripButton2, EventArgs.Empty)
-        Assert.AreEqual(6740.0, Blocs(Dessin, "FDP_FOLIO").Max(Function(b) b.Position.X))
-        Assert.AreEqual(18, Blocs(Dessin, "ELEM_DEPART").Count)
+        ' A block of another drawing, after the last sheet; a name that drawing lacks is told.
+        Dim Str_DWG As String = Fichier_test("Cadre.dwg")
+        File.WriteAllText(Str_DWG, "<Drawing version=""1""><Blocks><Block name=""*Model_Space"" />" &
+            "<Block name=""CADRE_CLIENT"" maxX=""2970"" maxY=""2100""><AttributeDefinition tag=""TITRE"" text=""Armoire"" /></Block>" &
+            "</Blocks><Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
+        Repondre(Str_DWG, "CADRE_CLIENT")
+        Cliquer("ToolStripButton_Inserer_dwg_Click")
+        Dim Cadre = Blocs(Dessin, "CADRE_CLIENT").Single
+        Assert.AreEqual(6740.0, Cadre.Position.X)
+        Assert.AreEqual("Armoire", Attribut(Cadre, "TITRE"))
+        Repondre(Str_DWG, "INCONNU", "OK")
+        Cliquer("ToolStripButton_Inserer_dwg_Click")
+        Assert.AreEqual(0, Reponses_restantes)
+        Assert.AreEqual(0, Blocs(Dessin, "INCONNU").Count)
     End Sub
 
     <Test>

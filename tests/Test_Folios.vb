@@ -105,6 +105,11 @@ Public Class Test_Folios
         Assert.AreEqual("Jeux de barres : Folio 3", Fenetre.DataGridView_Départs.Item("NOM_DEPART", 20).Value)
         Assert.IsTrue(Fenetre.bool_modif_Datagridview)
         Assert.IsTrue(Fenetre.Bool_modification_du_dwg)
+
+        ' An empty count box adds one folio.
+        Fenetre.ToolStripTextBox_Nbre_folio.Text = ""
+        Cliquer("Nouveau_FOLIO_ToolStripButton_Ajouter_Click")
+        Assert.AreEqual(4, Blocs(db, "FDP_FOLIO").Count)
     End Sub
 
     <Test>
