@@ -1,8 +1,16 @@
 Public Class Class_Outils
     Implements IDisposable
 
+    ''' <summary>True when the file cannot be opened for writing alone (open elsewhere or read-only); False when it is free or does not exist yet.</summary>
     Public Function FileInUse(Str_Path As String) As Boolean
-        Throw New NotImplementedException()
+        If Not IO.File.Exists(Str_Path) Then Return False
+        Try
+            Using Fichier As New IO.FileStream(Str_Path, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            End Using
+            Return False
+        Catch
+            Return True
+        End Try
     End Function
 
     Public Sub Suppresion_valeur_cellule_Datagridview(MyDatagridview As DataGridView)

@@ -23,9 +23,13 @@ Public Module Outils_Tests
         End Try
     End Function
 
-    ''' <summary>Reads a field of the object by name, whatever its access.</summary>
+    ''' <summary>Reads a field of the object by name, whatever its access, declared on its class or a base class.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
-        Return Objet.GetType.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
+        Dim Type_objet = Objet.GetType
+        Do While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
+            Type_objet = Type_objet.BaseType
+        Loop
+        Return Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
     End Function
 
     ''' <summary>Calls an event handler of the main window with empty arguments.</summary>

@@ -1,0 +1,281 @@
+Imports System.Reflection
+Imports ClosedXML.Excel
+Imports ZenneLin
+
+''' <summary>
+''' The Excel jobs: a schematic from a workbook (J15), the cable book and the calculation note
+''' (J16), the cable book out and back and cables from a workbook (J17), and the refusals they
+''' rest on. The workbooks are written through the program and read back here as .xlsx files.
+''' </summary>
+<TestFixture>
+Public Class Test_Excel
+
+    Private Dossier As String
+
+    <SetUp>
+    Public Sub Preparer()
+        Dossier = Path.Combine(Path.GetTempPath(), "Test_Excel_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Dossier)
+        Oublier_reponses()
+        ' What the program runs after a successful login, once for the run.
+        If Fenetre().DataGridView_Indice.RowCount = 0 Then
+            Appeler(Fenetre, "MAJ_Indice_Revision")
+            Appeler(Fenetre, "Intialiser_logiciel")
+        End If
+    End Sub
+
+    ' The folders are kept: the file dialogs of Mono open in the last folder used, and complain
+    ' when it has gone.
+    <TearDown>
+    Public Sub Nettoyer()
+        Oublier_reponses()
+    End Sub
+
+    <Test>
+    Public Sub J15_Schema_depuis_un_classeur_Excel()
+        Dim Forme = Fenetre()
+        ' A workbook from the model; no spreadsheet program is there to show it, whose message
+        ' is answered.
+        Dim Form_Excel As New Form_Excel_Schema
+        Dim Str_classeur = Path.Combine(Dossier, "Mon schema.xlsx")
+        Repondre(Str_classeur, "OK")
+        Try
+            Form_Excel.GetType.GetMethod("Button_fichier_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Form_Excel, {Nothing, EventArgs.Empty})
+        Catch ex As Exception
+            Console.WriteLine("DEBUG " & ex.InnerException.ToString())
+        End Try
+        Oublier_reponses()
+        Assert.IsTrue(File.Exists(Str_classeur))
+
+        Using Classeur As New XLWorkbook(Str_classeur)
+            Dim F = Classeur.Worksheet(1)
+            F.Cell(18, 8).Value = "Elec Nord"
+            F.Cell(21, 8).Value = "M. Martin"
+            F.Cell(28, 3).Value = "A-2024-017"
+            F.Cell(29, 3).Value = "Clinique du Parc"
+            F.Cell(28, 8).Value = "TGBT"
+            F.Cell(28, 13).Value = "12/03/2024"
+            F.Cell(30, 13).Value = "JD"
+            F.Cell(38, 3).Value = "TN-S"
+            F.Cell(38, 8).Value = 25
+            F.Cell(40, 3).Value = "Armoire 1#IP55"
+            F.Cell(38, 19).Value = "Oui"
+            ' Folio 1: two départs; folio 2: one.
+            F.Cell(54, 7).Value = "L1"
+            F.Cell(55, 7).Value = "PC1"
+            F.Cell(75, 7).Value = "CH1"
+            F.Cell(54, 1).Value = "Disjoncteur"
+            F.Cell(54, 2).Value = "Mono"
+            F.Cell(54, 3).Value = 10
+            F.Cell(54, 9).Value = "3G1.5"
+            F.Cell(54, 20).Value = "X1:1-3"
+            F.Cell(75, 12).Value = 60
+            Classeur.Save()
+        End Using
+        Repondre(Str_classeur)
+        Appeler(Form_Excel, "Button1_Click", Nothing, EventArgs.Empty)
+        Assert.AreEqual(Str_classeur, Form_Excel.TextBox_fil_excel.Text)
+
+        ' The grid as two folios give it: a gray folio line, then nine départ lines, twice.
+        Preparer_grille(20)
+        Repondre("OK")
+        Using My_class_excel As New Class_DRANERO_Excel
+            My_class_excel.Open_excel_schema(Form_Excel.TextBox_fil_excel.Text)
+            Forme.Schema_depuis_dans_excel(My_class_excel)
+        End Using
+        Oublier_reponses()
+
+        Assert.AreEqual("Elec Nord", Forme.TextBox_nom_societe.Text)
+        Assert.AreEqual("M. Martin", Forme.TextBox_Contact.Text)
+        Assert.AreEqual("A-2024-017", Forme.TextBox_numero_affaire.Text)
+        Assert.AreEqual("Clinique du Parc", Forme.TextBox_nom_client.Text)
+        Assert.AreEqual("TGBT", Forme.TextBox_titre_plan.Text)
+        Assert.AreEqual("12/03/2024", Forme.DataGridView_Indice("Column_Date", 0).Value)
+        Assert.AreEqual("JD", Forme.DataGridView_Indice("Column_Dessiné", 0).Value)
+        Assert.AreEqual("TN-S", Forme.TextBox_Régime_de_neutre.Text)
+        Assert.AreEqual("25", Forme.TextBox_IK1.Text)
+        Assert.AreEqual({"Armoire 1", "IP55"}, Forme.RichTextBox_descirption_armoire.Lines)
+        Dim G = Forme.DataGridView_Départs
+        Assert.AreEqual("L1", G("NOM_DEPART", 1).Value)
+        Assert.AreEqual("Disjoncteur", G("PROTECTION", 1).Value)
+        Assert.AreEqual("Mono", G("TYPE_PROTECTION", 1).Value)
+        Assert.AreEqual("10", G("INTENSITE", 1).Value)
+        Assert.AreEqual("3G1.5", G("CABLE", 1).Value)
+        Assert.AreEqual("X1:1-3", G("REPERE_RACCORDEMENT", 1).Value)
+        Assert.AreEqual("PC1", G("NOM_DEPART", 2).Value)
+        Assert.AreEqual("CH1", G("NOM_DEPART", 11).Value)
+        Assert.AreEqual("60", G("LONGUEUR", 11).Value)
+    End Sub
+
+    <Test>
+    Public Sub J16_Carnet_de_cables_et_note_de_calcul_depuis_la_grille()
+        Dim Forme = Fenetre()
+        Ouvrir_dessin_avec_affaire()
+        Remplir_grille()
+        Dim Str_carnet = Path.Combine(Dossier, "Carnet.xlsx")
+        ' Each step gets one answer more than it asks for, then forgets what is left: a message
+        ' shown by a fault takes an answer, and the test fails instead of waiting.
+        Repondre(Str_carnet, "No", "No")
+        Cliquer("Button_Creation_carnet_cable_Click")
+        Oublier_reponses()
+        Using Classeur As New XLWorkbook(Str_carnet)
+            Dim F = Classeur.Worksheet(1)
+            Assert.AreEqual("Tableau.dwg", F.Cell(2, 2).GetString())
+            Assert.AreEqual({"L1", "Eclairage  bureaux", "U-1000 R2V", "3G1.5", "25", "Q1", "X1:1-3"}, Ligne(F, 5, 7))
+            Assert.AreEqual("PC1", F.Cell(6, 1).GetString())
+            ' R1 has no cable; the gray folio line is not a départ.
+            Assert.AreEqual({"CH1", "Chauffage", "U-1000 AR2V", "5G6", "60", "Q11", ""}, Ligne(F, 7, 7))
+            Assert.IsTrue(F.Cell(8, 1).IsEmpty())
+        End Using
+
+        Dim Str_note = Path.Combine(Dossier, "Note.xlsx")
+        Repondre(Str_note, "No", "No")
+        Cliquer("Button_Note_de_calcul_Click")
+        Oublier_reponses()
+        Using Classeur As New XLWorkbook(Str_note)
+            Dim F = Classeur.Worksheet(1)
+            Assert.AreEqual("Tableau.dwg", F.Cell(2, 2).GetString())
+            Assert.AreEqual("A-2024-017", F.Cell(3, 2).GetString())
+            Assert.AreEqual("Clinique du Parc", F.Cell(4, 2).GetString())
+            Assert.AreEqual("TN-S", F.Cell(3, 5).GetString())
+            Assert.AreEqual("25 kA", F.Cell(4, 5).GetString())
+            Assert.AreEqual({"L1", "Eclairage  bureaux", "Disjoncteur", "Mono", "10", "30", "C", "3G1.5", "U-1000 R2V", "25", "1.2"}, Ligne(F, 8, 11))
+            Assert.AreEqual("CH1", F.Cell(10, 1).GetString())
+            Assert.IsTrue(F.Cell(11, 1).IsEmpty())
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub J17_Carnet_exporte_modifie_reimporte_puis_cables_depuis_Excel()
+        Dim Forme = Fenetre()
+        Remplir_grille()
+        Dim G = Forme.DataGridView_Départs
+        Forme.bool_open_dwg = True
+        Dim Str_carnet = Path.Combine(Dossier, "Carnet.xlsx")
+        Repondre(Str_carnet, "OK", "OK")
+        Cliquer("ToolStripMenuItem_carnet_exporter_excel_Click")
+        Oublier_reponses()
+
+        ' Edited as a person would: another cable for PC1, its length typed as a number.
+        Using Classeur As New XLWorkbook(Str_carnet)
+            Dim F = Classeur.Worksheet(1)
+            Assert.AreEqual("PC1", F.Cell(6, 1).GetString())
+            F.Cell(6, 3).Value = "U-1000 AR2V"
+            F.Cell(6, 4).Value = "3G4"
+            F.Cell(6, 5).Value = 55
+            Classeur.Save()
+        End Using
+        Repondre(Str_carnet, "OK", "OK")
+        Cliquer("ToolStripMenuItem_carnet_importer_excel_Click")
+        Oublier_reponses()
+        Assert.AreEqual({"U-1000 AR2V", "3G4", "55"}, {G("TYPE_CABLE", 2).Value, G("CABLE", 2).Value, G("LONGUEUR", 2).Value})
+        Assert.AreEqual("3G1.5", G("CABLE", 1).Value)
+
+        ' Three cables from a workbook, from line 8 on: the gray folio line 10 is stepped over.
+        Dim Str_cables = Path.Combine(Dossier, "Cables.xlsx")
+        File.Copy(New Class_Logiciel_DRANERO_Applicad().Path_Schema_Modele_Excel(), Str_cables)
+        Using Classeur As New XLWorkbook(Str_cables)
+            Dim F = Classeur.Worksheet(1)
+            For i = 0 To 2
+                F.Cell(5 + i, 1).Value = "E" & (i + 1)
+                F.Cell(5 + i, 2).Value = "Extérieur " & (i + 1)
+                F.Cell(5 + i, 3).Value = "CR1"
+                F.Cell(5 + i, 4).Value = "3G2.5"
+            Next
+            Classeur.Save()
+        End Using
+        G.CurrentCell = G("NOM_DEPART", 8)
+        Repondre(Str_cables, "OK")
+        Cliquer("ToolStripMenuItem_cable_depuis_excel_Click")
+        Oublier_reponses()
+        Assert.AreEqual({"E1", "E2", Nothing, "E3"}, {G("NOM_DEPART", 8).Value, G("NOM_DEPART", 9).Value, G("NOM_DEPART", 10).Value, G("NOM_DEPART", 11).Value})
+        Assert.AreEqual({"Extérieur 3", "CR1", "3G2.5"}, {G("DESCRIPTION", 11).Value, G("TYPE_CABLE", 11).Value, G("CABLE", 11).Value})
+    End Sub
+
+    <Test>
+    Public Sub Chemin_vide_et_classeur_illisible_refuses()
+        ' The form does not close on an empty workbook path.
+        Dim Form_Excel As New Form_Excel_Schema
+        Repondre("OK")
+        Appeler(Form_Excel, "Button_creer_Click", Nothing, EventArgs.Empty)
+        Assert.AreEqual(0, Reponses_restantes())
+        Assert.AreNotEqual(DialogResult.OK, Form_Excel.DialogResult)
+
+        ' A file that is no workbook is reported, and nothing is read from it.
+        Dim Str_faux = Path.Combine(Dossier, "Faux.xlsx")
+        File.WriteAllText(Str_faux, "pas un classeur")
+        Using My_class_excel As New Class_DRANERO_Excel
+            Repondre("OK")
+            My_class_excel.Open_excel_schema(Str_faux)
+            Assert.AreEqual(0, Reponses_restantes())
+            Assert.IsNull(My_class_excel.oSheet)
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Classeur_en_cours_d_utilisation_refuse()
+        Remplir_grille()
+        Dim Str_carnet = Path.Combine(Dossier, "Carnet.xlsx")
+        File.WriteAllText(Str_carnet, "ouvert ailleurs")
+        ' Replacing the file is confirmed beforehand: the dialog does not ask.
+        Fenetre().SaveFileDialog_Excel.OverwritePrompt = False
+        Using Ouvert As New FileStream(Str_carnet, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Repondre(Str_carnet, "OK")
+            Cliquer("Button_Creation_carnet_cable_Click")
+            Assert.AreEqual(0, Reponses_restantes())
+        End Using
+        Fenetre().SaveFileDialog_Excel.OverwritePrompt = True
+        Assert.AreEqual("ouvert ailleurs", File.ReadAllText(Str_carnet))
+    End Sub
+
+    ''' <summary>Empty départ grid of that many lines; lines 0 and 10 are gray folio lines.</summary>
+    Private Sub Preparer_grille(Int_lignes As Integer)
+        Dim Forme = Fenetre()
+        Forme.bool_modif_Datagridview = False
+        Dim G = Forme.DataGridView_Départs
+        G.Rows.Clear()
+        G.Rows.Add(Int_lignes)
+        For i = 0 To Int_lignes - 1 Step 10
+            G("NOM_DEPART", i).Style.BackColor = Color.Gray
+        Next
+        Forme.OpenFileDialog_DWG.FileName = Path.Combine(Dossier, "Tableau.dwg")
+    End Sub
+
+    ''' <summary>Two folios: L1, PC1, R1 (no cable) on the first, CH1 on the second.</summary>
+    Private Sub Remplir_grille()
+        Preparer_grille(20)
+        Dim G = Fenetre().DataGridView_Départs
+        Dim Colonnes = {"NOM_DEPART", "DESCRIPTION", "TYPE_CABLE", "CABLE", "LONGUEUR", "REPERE", "REPERE_RACCORDEMENT", "PROTECTION", "TYPE_PROTECTION", "INTENSITE", "DIFFERENTIEL", "TYPE", "PUISSANCE"}
+        Dim Departs = {
+            New Object() {1, "L1", "Eclairage # bureaux", "U-1000 R2V", "3G1.5", "25", "Q1", "X1:1-3", "Disjoncteur", "Mono", "10", "30", "C", "1.2"},
+            New Object() {2, "PC1", "Prises", "U-1000 R2V", "3G2.5", "40", "Q2", "X1:4-6", "Disjoncteur", "Mono", "16", "30", "C", "3"},
+            New Object() {3, "R1", "Réserve", Nothing, Nothing, Nothing, "Q3", Nothing, "Disjoncteur", "Mono", "16", Nothing, "C", Nothing},
+            New Object() {11, "CH1", "Chauffage", "U-1000 AR2V", "5G6", "60", "Q11", Nothing, "Disjoncteur", "Tétra", "32", Nothing, "D", "18"}}
+        For Each Depart In Departs
+            For c = 0 To Colonnes.Length - 1
+                G(Colonnes(c), CInt(Depart(0))).Value = Depart(c + 1)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>A drawing whose cover page holds the job data, made the current drawing.</summary>
+    Private Sub Ouvrir_dessin_avec_affaire()
+        Dim Str_dessin = Path.Combine(Dossier, "Affaire.dwg")
+        File.WriteAllText(Str_dessin,
+            "<Drawing version=""1""><Blocks>" &
+            "<Block name=""*Model_Space""><BlockReference name=""FDP_PDG"" x=""0"" y=""0"">" &
+            "<Attribute tag=""NUMAFF"" text=""A-2024-017"" /><Attribute tag=""NOMCLIENT"" text=""Clinique du Parc"" />" &
+            "<Attribute tag=""TITREAFFAIRE"" text=""Rénovation"" /><Attribute tag=""REGIME"" text=""TN-S"" />" &
+            "<Attribute tag=""IK1"" text=""25 kA"" /><Attribute tag=""IK2"" text=""18 kA"" />" &
+            "</BlockReference></Block><Block name=""FDP_PDG"" /></Blocks>" &
+            "<Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
+        Dim db As New Teigha.DatabaseServices.Database(False, False)
+        db.ReadDwgFile(Str_dessin, Teigha.DatabaseServices.FileOpenMode.OpenForReadAndAllShare, False, Nothing)
+        GetType(Form_Schema_Elec).GetField("db", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Fenetre(), db)
+    End Sub
+
+    Private Function Ligne(F As IXLWorksheet, Int_ligne As Integer, Int_colonnes As Integer) As String()
+        Return Enumerable.Range(1, Int_colonnes).Select(Function(c) F.Cell(Int_ligne, c).GetString()).ToArray()
+    End Function
+
+End Class
