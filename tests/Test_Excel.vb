@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Xml.Linq
 Imports ClosedXML.Excel
 Imports ZenneLin
 
@@ -39,11 +40,7 @@ Public Class Test_Excel
         Dim Form_Excel As New Form_Excel_Schema
         Dim Str_classeur = Path.Combine(Dossier, "Mon schema.xlsx")
         Repondre(Str_classeur, "OK")
-        Try
-            Form_Excel.GetType.GetMethod("Button_fichier_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Form_Excel, {Nothing, EventArgs.Empty})
-        Catch ex As Exception
-            Console.WriteLine("DEBUG " & ex.InnerException.ToString())
-        End Try
+        Appeler(Form_Excel, "Button_fichier_Click", Nothing, EventArgs.Empty)
         Oublier_reponses()
         Assert.IsTrue(File.Exists(Str_classeur))
 
@@ -60,7 +57,11 @@ Public Class Test_Excel
             F.Cell(38, 8).Value = 25
             F.Cell(40, 3).Value = "Armoire 1#IP55"
             F.Cell(38, 19).Value = "Oui"
-            ' Folio 1: two départs; folio 2: one.
+            F.Cell(47, 1).Value = "Tri"
+            F.Cell(47, 2).Value = "Amont Arrivee"
+            F.Cell(47, 11).Value = "JDB1"
+            ' Folio 1: two départs; folio 2: one, which reaches the grid once the creation inserts
+            ' the folio (Création_folios_ou_pdg_ou_sommaire_ou_carnet_cables).
             F.Cell(54, 7).Value = "L1"
             F.Cell(55, 7).Value = "PC1"
             F.Cell(75, 7).Value = "CH1"
@@ -72,12 +73,22 @@ Public Class Test_Excel
             F.Cell(75, 12).Value = 60
             Classeur.Save()
         End Using
+        ' The workbook chosen in the Excel form.
         Repondre(Str_classeur)
         Appeler(Form_Excel, "Button1_Click", Nothing, EventArgs.Empty)
         Assert.AreEqual(Str_classeur, Form_Excel.TextBox_fil_excel.Text)
 
-        ' The grid as two folios give it: a gray folio line, then nine départ lines, twice.
-        Preparer_grille(20)
+        ' The drawing the creation starts from, as a new schematic gets it: the model, and the
+        ' départ grid read from it.
+        Dim Str_dessin = Path.Combine(Dossier, "Depuis Excel.dwg")
+        File.Copy(New Class_Logiciel_DRANERO_Applicad().Path_Schema_Elec_Modele_Dwg(), Str_dessin)
+        Dim db = Dessin_courant(Str_dessin)
+        Forme.bool_modif_Datagridview = False
+        Using Lecture As New Class_Read_Save_Schema
+            Lecture.Read_Schema_pour_remplir_datagridview_départ(db, Forme.DataGridView_Départs)
+        End Using
+        Forme.bool_modif_Datagridview = True
+
         Repondre("OK")
         Using My_class_excel As New Class_DRANERO_Excel
             My_class_excel.Open_excel_schema(Form_Excel.TextBox_fil_excel.Text)
@@ -103,8 +114,13 @@ Public Class Test_Excel
         Assert.AreEqual("3G1.5", G("CABLE", 1).Value)
         Assert.AreEqual("X1:1-3", G("REPERE_RACCORDEMENT", 1).Value)
         Assert.AreEqual("PC1", G("NOM_DEPART", 2).Value)
-        Assert.AreEqual("CH1", G("NOM_DEPART", 11).Value)
-        Assert.AreEqual("60", G("LONGUEUR", 11).Value)
+
+        ' The drawing, saved and read back: the busbar of folio 1.
+        db.SaveAs(Str_dessin, Teigha.DatabaseServices.DwgVersion.Current)
+        Dim Dessin = XDocument.Load(Str_dessin)
+        Dim Jdb = Dessin.Descendants("BlockReference").Where(Function(B) B.Attribute("name").Value = "JDB_AMONT_ARRIVEE_3").ToList()
+        Assert.AreEqual(1, Jdb.Count)
+        Assert.IsTrue(Jdb(0).Elements("Attribute").Any(Function(A) A.Attribute("text").Value = "JDB1"))
     End Sub
 
     <Test>
@@ -269,10 +285,16 @@ Public Class Test_Excel
             "<Attribute tag=""IK1"" text=""25 kA"" /><Attribute tag=""IK2"" text=""18 kA"" />" &
             "</BlockReference></Block><Block name=""FDP_PDG"" /></Blocks>" &
             "<Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
+        Dessin_courant(Str_dessin)
+    End Sub
+
+    ''' <summary>The drawing at that path read and made the current drawing of the main window.</summary>
+    Private Function Dessin_courant(Str_dessin As String) As Teigha.DatabaseServices.Database
         Dim db As New Teigha.DatabaseServices.Database(False, False)
         db.ReadDwgFile(Str_dessin, Teigha.DatabaseServices.FileOpenMode.OpenForReadAndAllShare, False, Nothing)
         GetType(Form_Schema_Elec).GetField("db", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Fenetre(), db)
-    End Sub
+        Return db
+    End Function
 
     Private Function Ligne(F As IXLWorksheet, Int_ligne As Integer, Int_colonnes As Integer) As String()
         Return Enumerable.Range(1, Int_colonnes).Select(Function(c) F.Cell(Int_ligne, c).GetString()).ToArray()
