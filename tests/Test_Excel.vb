@@ -30,6 +30,7 @@ Public Class Test_Excel
     <TearDown>
     Public Sub Nettoyer()
         Oublier_reponses()
+        Fenetre().bool_open_dwg = False
     End Sub
 
     <Test>
