@@ -23,12 +23,12 @@ Public Module Outils_Tests
         End Try
     End Function
 
-    ''' <summary>Reads a field of the object by name, whatever its access, its own class's or a base class's.</summary>
+    ''' <summary>Reads a field of the object by name, whatever its access, declared on its class or a base class.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
-        Dim Type_objet As Type = Objet.GetType
-        While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
+        Dim Type_objet = Objet.GetType
+        Do While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
             Type_objet = Type_objet.BaseType
-        End While
+        Loop
         Return Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
     End Function
 
