@@ -152,6 +152,16 @@ Partial Public Class Form_Schema_Elec
             Bool_modification_du_dwg = True
         End If
     End Sub
+    Private Sub Button_valider_maj_icc_Click(sender As Object, e As EventArgs) Handles Button_valider_maj_icc.Click
+        If bool_open_dwg = True Then
+            Using Outil_Schema As New Class_Outils_Schema
+                ' The cabinet description goes back with "\P" line breaks, as the reader expects.
+                Outil_Schema.Mise_a_jour_informations_ICC(db, TextBox_IK1.Text, TextBox_IK2.Text, TextBox_Régime_de_neutre.Text, String.Join("\P", RichTextBox_descirption_armoire.Lines))
+            End Using
+            MsgBox(My.Resources.Resources.Traitement_terminé, MsgBoxStyle.Information, "DRANERO-BRASANIX")
+            Bool_modification_du_dwg = True
+        End If
+    End Sub
     Public Sub Reperer_bornes()
         Using Outil_Schema As New Class_Outils_Schema
             ' Terminals use no letter, folio or number options, so all four pattern controls are
@@ -256,6 +266,11 @@ Partial Public Class Form_Schema_Elec
 
         End If
         If CheckBox_MAJ_Carnet_cables.Checked = True Then
+            ' The cable book takes its marks from the grid, so the grid first reads the marks
+            ' just written.
+            Using read_save_schema As New Class_Read_Save_Schema
+                read_save_schema.Read_Schema_pour_remplir_datagridview_départ(db, DataGridView_Départs)
+            End Using
             Using Outil_Schema As New Class_Outils_Schema
                 Outil_Schema.Mise_a_jour_carnet_cables(db, TreeView_Folio, DataGridView_Départs)
             End Using
