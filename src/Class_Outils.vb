@@ -250,8 +250,10 @@ Public Class Class_Outils
     Public Sub resizeImage(Str_source As String, Str_destination As String, Dbl_largeur As Double, Dbl_hauteur As Double)
         Try
             Using Image_source As Image = Image.FromFile(Str_source)
-                Using Image_finale As New Bitmap(Image_source, CInt(Dbl_largeur), CInt(Dbl_hauteur))
-                    Image_finale.Save(Str_destination, ImageFormat.Jpeg)
+                ' Saved through a file stream, whose path goes through the framework's file
+                ' handling like every other path of the program.
+                Using Image_finale As New Bitmap(Image_source, CInt(Dbl_largeur), CInt(Dbl_hauteur)), Flux As New FileStream(Str_destination, FileMode.Create)
+                    Image_finale.Save(Flux, ImageFormat.Jpeg)
                 End Using
             End Using
         Catch ex As Exception

@@ -151,6 +151,8 @@ Public Class Test_Reperage
         Ouvrir(Str_Fichier)
         Dim Forme = Fenetre()
         Forme.My_Form_Parametre.NumericUpDown_debut_Reperage.Value = 1
+        Forme.My_Form_Parametre.CheckBox_Separer_borne_par_mise_a_la_linge.Checked = False
+        Forme.My_Form_Parametre.CheckBox_Supprimer_espace_borne.Checked = False
         Mode(Forme.TextBox_Texte_Prot, "Q", Forme.RadioButton_lettre_Prot, Forme.RadioButton_numero_Prot, Forme.CheckBox_folio_protection, False, True)
         Mode(Forme.TextBox_texte_contacteur, "KM", Forme.RadioButton_lettre_contacteur, Forme.RadioButton_numero_contacteur, Forme.CheckBox_Folio_Contacteur, False, True)
         Mode(Forme.TextBox_texte_tel, "KL", Forme.RadioButton_lettre_tel, Forme.RadioButton_numero_tel, Forme.CheckBox_Folio_Telerupt, False, True)
