@@ -26,11 +26,10 @@ Public Module Outils_Tests
     ''' <summary>Reads a field of the object by name, whatever its access, in its class or a base class.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
         Dim Type_objet As Type = Objet.GetType
-        Do
-            Dim Info = Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
-            If Info IsNot Nothing Then Return Info.GetValue(Objet)
+        While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
             Type_objet = Type_objet.BaseType
-        Loop
+        End While
+        Return Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
     End Function
 
     ''' <summary>Calls an event handler of the main window with empty arguments.</summary>
@@ -49,6 +48,8 @@ Public Module Outils_Tests
     ''' Action(Of Form) is run on the window itself.
     ''' </summary>
     Public Sub Repondre(ParamArray Liste() As Object)
+        ' A file dialog shown again is the same window as before, and is answered again.
+        Fenetre_traitee = Nothing
         For Each Reponse In Liste
             Reponses.Enqueue(Reponse)
         Next
@@ -74,7 +75,6 @@ Public Module Outils_Tests
         Next
         If Modale Is Nothing OrElse Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
         Fenetre_traitee = Modale
-        AddHandler Modale.VisibleChanged, AddressOf Fenetre_fermee
         Dim Reponse = Reponses.Dequeue()
         If TypeOf Reponse Is Action(Of Form) Then
             DirectCast(Reponse, Action(Of Form))(Modale)
@@ -105,14 +105,6 @@ Public Module Outils_Tests
             End If
         Next
         Modale.DialogResult = If(Texte = "Cancel", DialogResult.Cancel, DialogResult.OK)
-    End Sub
-
-    ''' <summary>A window answered is answered again when it shows anew (a file dialog does).</summary>
-    Private Sub Fenetre_fermee(sender As Object, e As EventArgs)
-        Dim Fenetre_cachee As Form = sender
-        If Fenetre_cachee.Visible Then Exit Sub
-        RemoveHandler Fenetre_cachee.VisibleChanged, AddressOf Fenetre_fermee
-        If Fenetre_cachee Is Fenetre_traitee Then Fenetre_traitee = Nothing
     End Sub
 
     Private Sub Chercher(Parent As Control, Boutons As List(Of Button), Zones As List(Of TextBox))
