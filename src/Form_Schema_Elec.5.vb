@@ -24,6 +24,8 @@ Partial Public Class Form_Schema_Elec
 
     Public Sub New()
         InitializeComponent()
+        ' The reader and Bloc_Depart_Save_Attribut keep the block's references in this hidden column.
+        DataGridView_Départs.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "Column_Reference", .Visible = False})
         ' Mono reads the root node from the resources without its Name, which the folio code uses.
         TreeView_Folio.Nodes(0).Name = "Noeud_Folios"
     End Sub

@@ -23,9 +23,13 @@ Public Module Outils_Tests
         End Try
     End Function
 
-    ''' <summary>Reads a field of the object by name, whatever its access.</summary>
+    ''' <summary>Reads a field of the object by name, whatever its access, in its class or a base class.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
-        Return Objet.GetType.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
+        Dim Type_objet As Type = Objet.GetType
+        While Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic) Is Nothing
+            Type_objet = Type_objet.BaseType
+        End While
+        Return Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
     End Function
 
     ''' <summary>Calls an event handler of the main window with empty arguments.</summary>
@@ -44,6 +48,8 @@ Public Module Outils_Tests
     ''' Action(Of Form) is run on the window itself.
     ''' </summary>
     Public Sub Repondre(ParamArray Liste() As Object)
+        ' A file dialog shown again is the same window as before, and is answered again.
+        Fenetre_traitee = Nothing
         For Each Reponse In Liste
             Reponses.Enqueue(Reponse)
         Next
