@@ -865,8 +865,8 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
         End Using
     End Sub
     ''' <summary>
-    ''' The ByRef order here is left, right, name, while Bloc_JDB_Save_Attribut takes right, name,
-    ''' left, so each call site must follow its own signature. An argument whose tag is not found on
+    ''' The ByRef order here is left, right, name, while Bloc_JDB_Save_Attribut takes left, name,
+    ''' right, so each call site must follow its own signature. An argument whose tag is not found on
     ''' the block keeps the value passed in.
     ''' </summary>
     Private Sub Bloc_JDB_Read_Attribut(ByVal db As Database, ByRef Str_Repere_Gauche As String, ByRef Str_Repere_Droit As String, ByRef Str_Nom_JDB As String, ByVal Str_Handle As String)
@@ -1102,10 +1102,10 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
         MyClass_outils.Trier_Datagridview_Deux_Colonnes(Création_datagridview_liste_bloc, "Column_X", "Column_Y")
     End Function
     ''' <summary>
-    ''' The parameter order is right, name, left, which differs from Bloc_JDB_Read_Attribut.
+    ''' The parameter order is left, name, right, which differs from Bloc_JDB_Read_Attribut.
     ''' Attributes whose tag matches none of the three busbar tags are left untouched.
     ''' </summary>
-    Public Sub Bloc_JDB_Save_Attribut(ByVal db As Database, ByVal Str_Repere_Droit As String, ByVal Str_Nom_JDB As String, ByVal Str_Repere_Gauche As String, ByVal Str_Handle As String)
+    Public Sub Bloc_JDB_Save_Attribut(ByVal db As Database, ByVal Str_Repere_Gauche As String, ByVal Str_Nom_JDB As String, ByVal Str_Repere_Droit As String, ByVal Str_Handle As String)
         'écrint attributs pour un JDB
         Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
@@ -1694,7 +1694,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' uses the upstream or downstream fallback computed from the folio instead. It then writes the
     ''' three busbar labels into the new block. The new handle is not returned to the caller.
     ''' </summary>
-    Public Sub Bloc_JDB_Modification(ByVal db As Database, ByVal Str_Type_JDB As String, ByVal Str_Symbole_JDB As String, ByVal Str_Handle_JDB As String, ByVal Str_Handle_FOLIO As String, ByVal Type_de_modif As Type_modif_JDB, ByVal Str_Repere_Droit As String, ByVal Str_Nom_JDB As String, ByVal Str_Repere_Gauche As String)
+    Public Sub Bloc_JDB_Modification(ByVal db As Database, ByVal Str_Type_JDB As String, ByVal Str_Symbole_JDB As String, ByVal Str_Handle_JDB As String, ByVal Str_Handle_FOLIO As String, ByVal Type_de_modif As Type_modif_JDB, ByVal Str_Repere_Gauche As String, ByVal Str_Nom_JDB As String, ByVal Str_Repere_Droit As String)
         'Cette modification s'applique tres certainement au bloc JDB
         'ajout du bloc
         Dim Point_3d_insertion As New Point3d(0, 0, 0)
@@ -1732,7 +1732,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     ' to write the labels. The caller still holds the old, deleted handle.
                     MyClass_Insertion_Modification.Insertion_Bloc_Model_Space(db, Str_bloc_a_inserer, Point_3d_insertion, Str_handle_bloc_insere)
                     'Mise à jour de cet ajout dans le fichier schema elec (ajouter ici les attributs)
-                    Bloc_JDB_Save_Attribut(db, Str_Repere_Droit, Str_Nom_JDB, Str_Repere_Gauche, Str_handle_bloc_insere)
+                    Bloc_JDB_Save_Attribut(db, Str_Repere_Gauche, Str_Nom_JDB, Str_Repere_Droit, Str_handle_bloc_insere)
                 End Using
 
             End If
