@@ -46,7 +46,7 @@ Public Class Test_Grille
         Rouvrir()
     End Sub
 
-    ''' <summary>The row of a départ grid: its folio rows and its départ rows, folio by folio.</summary>
+    ''' <summary>The grid row of départ Int_depart of folio Int_folio (0: the folio's gray row).</summary>
     Private Function Rangee(Int_folio As Integer, Int_depart As Integer) As Integer
         Dim Int_rangee As Integer = -1
         Dim Int_numero As Integer = 0
@@ -67,28 +67,17 @@ Public Class Test_Grille
         Ouvrir_schema_deux_folios()
         Dim G = Fenetre.DataGridView_Départs
         Dim r = Rangee(2, 1)
-        G("NOM_DEPART", r).Value = "D201"
-        G("DESCRIPTION", r).Value = "Eclairage # Bureau # Etage 1"
-        G("TYPE_CABLE", r).Value = "U-1000 R2V"
-        G("CABLE", r).Value = "3G2,5"
-        G("COMMENTAIRE", r).Value = "Tri 16A"
-        G("TYPE_PROTECTION", r).Value = "Tri"
-        G("PROTECTION", r).Value = "Disjoncteur"
-        G("REPERE", r).Value = "Q201"
-        G("INTENSITE", r).Value = "16A"
-        G("DIFFERENTIEL", r).Value = "30mA"
-        G("ACCESSOIRE_PROTECTION", r).Value = "Bobine MX"
-        G("REPERE_ACCESSOIRE_PROTECTION", r).Value = "MX201"
-        G("APRES_PROT", r).Value = "Contacteur"
-        G("REPERE_APRES_PROT", r).Value = "KM201"
-        G("RACCORDEMENT", r).Value = "Bornes"
-        G("REPERE_RACCORDEMENT", r).Value = "X201"
-        G("AMONT_RAC", r).Value = "Sur JDB Aval"
+        Dim Saisie = {"NOM_DEPART=D201", "DESCRIPTION=Eclairage # Bureau # Etage 1", "TYPE_CABLE=U-1000 R2V", "CABLE=3G2,5", "COMMENTAIRE=Tri 16A",
+                       "TYPE_PROTECTION=Tri", "PROTECTION=Disjoncteur", "REPERE=Q201", "INTENSITE=16A", "DIFFERENTIEL=30mA", "ACCESSOIRE_PROTECTION=Bobine MX",
+                       "REPERE_ACCESSOIRE_PROTECTION=MX201", "APRES_PROT=Contacteur", "REPERE_APRES_PROT=KM201", "RACCORDEMENT=Bornes", "REPERE_RACCORDEMENT=X201", "AMONT_RAC=Sur JDB Aval"}
+        For Each Valeur In Saisie
+            G(Valeur.Split("="c)(0), r).Value = Valeur.Split("="c)(1)
+        Next
         Assert.IsTrue(Fenetre.Bool_modification_du_dwg)
         Enregistrer_et_rouvrir()
 
-        Dim Colonnes = {"NOM_DEPART", "DESCRIPTION", "TYPE_CABLE", "CABLE", "COMMENTAIRE", "TYPE_PROTECTION", "PROTECTION", "REPERE", "INTENSITE", "DIFFERENTIEL", "ACCESSOIRE_PROTECTION", "REPERE_ACCESSOIRE_PROTECTION", "APRES_PROT", "REPERE_APRES_PROT", "RACCORDEMENT", "REPERE_RACCORDEMENT", "AMONT_RAC"}
-        Assert.AreEqual("D201|Eclairage # Bureau # Etage 1|U-1000 R2V|3G2,5|Tri 16A|Tri|Disjoncteur|Q201|16A|30mA|Bobine MX|MX201|Contacteur|KM201|Bornes|X201|Sur JDB Aval", Valeurs(r, Colonnes))
+        ' The drawing read back gives every value typed.
+        Assert.AreEqual(Saisie, Saisie.Select(Function(v) v.Split("="c)(0) & "=" & CStr(G(v.Split("="c)(0), r).Value)).ToArray())
         ' The protection is drawn in its départ's column.
         Using Outils As New Class_Outils_Schema
             Dim db = Champ(Fenetre, "db")
