@@ -36,18 +36,19 @@ Public Class Class_DRANERO_Teigha
 #Region "Ouverture et sauvegarde"
     ''' <summary>
     ''' Reads the file into a new database and sets up the layout manager, the display device on the
-    ''' panel and the list of layouts. On failure the user is told, db is left as it was and
-    ''' Bool_error is True.
+    ''' panel and the list of layouts. On failure the user is told, Bool_error is True and a blank
+    ''' drawing takes the file's place, so that what the caller reads from db next finds nothing.
     ''' </summary>
     Public Sub Open_DWG(ByRef db As Database, ByRef hDevice As LayoutHelperDevice, ByRef lm As LayoutManager, MyCombobox As ToolStripComboBox, panel As Panel, Str_Path_DWG As String, MyCombobox_presentation As ToolStripComboBox, Bool_affichage As Boolean, ByRef Bool_error As Boolean)
         Dim db_lu As New Database(False, False)
+        Bool_error = False
         Try
             db_lu.ReadDwgFile(Str_Path_DWG, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
         Catch ex As Teigha.Runtime.Exception
             db_lu.Dispose()
             MsgBox(My.Resources.Erreur & ex.Message, MsgBoxStyle.Critical, "DRANERO-BrasaNix")
             Bool_error = True
-            Exit Sub
+            db_lu = New Database(True, True)
         End Try
         db = db_lu
         lm = New LayoutManager(db)
@@ -58,7 +59,6 @@ Public Class Class_DRANERO_Teigha
             hDevice.OnSize(panel.Bounds)
             hDevice.Update()
         End If
-        Bool_error = False
     End Sub
 
     ''' <summary>Saves the drawing to the file named by the dialog. Bool_ok is False on failure.</summary>
@@ -124,16 +124,20 @@ Public Class Class_DRANERO_Teigha
         End Using
     End Sub
 
-    ''' <summary>Stores the view of the device in the drawing, so that it is saved with it.</summary>
+    ''' <summary>
+    ''' Stores the view of the device in the drawing, so that it is saved with it. The drawing
+    ''' keeps the view of the model only: a layout is always shown whole.
+    ''' </summary>
     Public Sub Save_localisation_view(db As Database, hDevice As LayoutHelperDevice)
         If hDevice Is Nothing Then Exit Sub
+        If New LayoutManager(db).CurrentLayout <> "Model" Then Exit Sub
         db.ViewCenter = hDevice.ViewCenter
         db.ViewHeight = hDevice.ViewHeight
     End Sub
 
     ''' <summary>
     ''' Shows the whole of the current layout (every block of model space, or the sheet of a paper
-    ''' layout), then stores that view in the drawing.
+    ''' layout), then stores that view in the drawing (see Save_localisation_view).
     ''' </summary>
     Public Sub Modification_View_Extents_et_save_localisation_view(db As Database, hDevice As LayoutHelperDevice)
         If hDevice Is Nothing Then Exit Sub
