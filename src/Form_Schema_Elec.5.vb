@@ -205,10 +205,6 @@ Partial Public Class Form_Schema_Elec
         ' MAJ Du datagridview indice de révision
         MAJ_Indice_Revision()
 
-        ' Booleen gestion sauvegarde dwg
-        ' Nouveau fichier non enregistré
-        Bool_New_fichier_dwg = False
-
         ' Efface la treeview
         Using class_schema As New Class_Outils_Schema
             ' The tree is rebuilt from the current db. When called after a drawing is closed, this
