@@ -23,9 +23,14 @@ Public Module Outils_Tests
         End Try
     End Function
 
-    ''' <summary>Reads a field of the object by name, whatever its access.</summary>
+    ''' <summary>Reads a field of the object by name, whatever its access, in its class or a base class.</summary>
     Public Function Champ(Objet As Object, Str_Nom As String) As Object
-        Return Objet.GetType.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(Objet)
+        Dim Type_objet As Type = Objet.GetType
+        Do
+            Dim Info = Type_objet.GetField(Str_Nom, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
+            If Info IsNot Nothing Then Return Info.GetValue(Objet)
+            Type_objet = Type_objet.BaseType
+        Loop
     End Function
 
     ''' <summary>Calls an event handler of the main window with empty arguments.</summary>
@@ -48,6 +53,9 @@ Public Module Outils_Tests
             Reponses.Enqueue(Reponse)
         Next
         If Minuterie Is Nothing Then
+            ' Mono's file dialogs may start on the desktop folder, and stop on a warning when it
+            ' does not exist.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
             Minuterie = New Timer With {.Interval = 50}
             Minuterie.Start()
         End If
@@ -67,9 +75,31 @@ Public Module Outils_Tests
         For Each F As Form In Application.OpenForms
             If F.Modal AndAlso F.Visible Then Modale = F
         Next
-        If Modale Is Nothing OrElse Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
+        If Modale Is Nothing Then Exit Sub
+        If Modale.GetType.Name = "MessageBoxForm" AndAlso Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType.Name = "DialogForm" AndAlso F.Visible) Then
+            ' Mono's file dialog warns, with an OK button only, when the folder it starts on does
+            ' not exist (the last folder used by any run, kept in ~/.mono): that window is not the
+            ' program's and takes no answer.
+            Dim Boutons_avertissement As New List(Of Button)
+            Chercher(Modale, Boutons_avertissement, New List(Of TextBox))
+            If Boutons_avertissement.Count = 1 Then
+                Boutons_avertissement(0).PerformClick()
+                Exit Sub
+            End If
+        End If
+        If Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
+        ' A window answered is left alone while it closes. A file dialog shows the same window
+        ' again at its next use, which is then a new one to answer.
         Fenetre_traitee = Modale
+        RemoveHandler Modale.VisibleChanged, AddressOf Fenetre_cachee
+        AddHandler Modale.VisibleChanged, AddressOf Fenetre_cachee
         Dim Reponse = Reponses.Dequeue()
+        ' The answer is given once this tick is over: a window it opens (a warning of the file
+        ' dialog) is then answered by the next ticks.
+        Modale.BeginInvoke(New Action(Sub() Appliquer(Modale, Reponse)))
+    End Sub
+
+    Private Sub Appliquer(Modale As Form, Reponse As Object)
         If TypeOf Reponse Is Action(Of Form) Then
             DirectCast(Reponse, Action(Of Form))(Modale)
             Exit Sub
@@ -99,6 +129,10 @@ Public Module Outils_Tests
             End If
         Next
         Modale.DialogResult = If(Texte = "Cancel", DialogResult.Cancel, DialogResult.OK)
+    End Sub
+
+    Private Sub Fenetre_cachee(sender As Object, e As EventArgs)
+        If sender Is Fenetre_traitee AndAlso Not DirectCast(sender, Form).Visible Then Fenetre_traitee = Nothing
     End Sub
 
     Private Sub Chercher(Parent As Control, Boutons As List(Of Button), Zones As List(Of TextBox))
