@@ -112,14 +112,16 @@ Public Class Test_Cycle
 
     <Test>
     Public Sub J3_Nouveau_schema_depuis_le_modele()
-        Dim Str_Modele As String = New Class_Logiciel_DRANERO_Brasanix().Path_Schema_Elec_Modele_Dwg()
-        Assume.That(File.Exists(Str_Modele), "the model drawing is not shipped yet")
         Dim My_Fichier_Ini As New Class_Fichier_Ini
+        Dim Str_Societe As String = My_Fichier_Ini.Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM")
         My_Fichier_Ini.Function_Write_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", "Elec Test")
         Dim Str_Path As String = Path.Combine(Str_Dossier, "Nouveau.dwg")
-
-        Repondre(Str_Path)
-        Cliquer("NouveauToolStripButton_Click")
+        Try
+            Repondre(Str_Path)
+            Cliquer("NouveauToolStripButton_Click")
+        Finally
+            My_Fichier_Ini.Function_Write_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", Str_Societe)
+        End Try
 
         Dim Forme = Fenetre()
         Assert.IsTrue(Forme.bool_open_dwg)
@@ -130,6 +132,7 @@ Public Class Test_Cycle
         StringAssert.StartsWith("Folio 001", Textes_arbre()(1))
         Assert.AreEqual("Jeux de barres : Folio 1", Noms_departs()(0))
         Assert.AreEqual(10, Noms_departs().Length, "a folio row and its 9 départs")
+        ' The company comes from the settings.
         Assert.AreEqual("Elec Test", Forme.TextBox_nom_societe.Text)
     End Sub
 
