@@ -48,8 +48,6 @@ Public Module Outils_Tests
     ''' Action(Of Form) is run on the window itself.
     ''' </summary>
     Public Sub Repondre(ParamArray Liste() As Object)
-        ' A file dialog shown again is the same window as before, and is answered again.
-        Fenetre_traitee = Nothing
         For Each Reponse In Liste
             Reponses.Enqueue(Reponse)
         Next
