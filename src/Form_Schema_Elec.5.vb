@@ -24,6 +24,8 @@ Partial Public Class Form_Schema_Elec
 
     Public Sub New()
         InitializeComponent()
+        ' The reader and Bloc_Depart_Save_Attribut keep the block's references in this hidden column.
+        DataGridView_Départs.Columns.Add(New DataGridViewTextBoxColumn With {.Name = "Column_Reference", .Visible = False})
         ' Mono reads the root node from the resources without its Name, which the folio code uses.
         TreeView_Folio.Nodes(0).Name = "Noeud_Folios"
     End Sub
@@ -204,10 +206,6 @@ Partial Public Class Form_Schema_Elec
 
         ' MAJ Du datagridview indice de révision
         MAJ_Indice_Revision()
-
-        ' Booleen gestion sauvegarde dwg
-        ' Nouveau fichier non enregistré
-        Bool_New_fichier_dwg = False
 
         ' Efface la treeview
         Using class_schema As New Class_Outils_Schema

@@ -48,10 +48,15 @@ Public Module Outils_Tests
     ''' Action(Of Form) is run on the window itself.
     ''' </summary>
     Public Sub Repondre(ParamArray Liste() As Object)
+        ' A file dialog shown again is the same window as before, and is answered again.
+        Fenetre_traitee = Nothing
         For Each Reponse In Liste
             Reponses.Enqueue(Reponse)
         Next
         If Minuterie Is Nothing Then
+            ' Mono's file dialogs may start on the desktop folder, and stop on a warning when it
+            ' does not exist.
+            Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
             Minuterie = New Timer With {.Interval = 50}
             Minuterie.Start()
         End If
@@ -71,10 +76,31 @@ Public Module Outils_Tests
         For Each F As Form In Application.OpenForms
             If F.Modal AndAlso F.Visible Then Modale = F
         Next
-        If Modale Is Nothing OrElse Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
+        If Modale Is Nothing Then Exit Sub
+        If Modale.GetType.Name = "MessageBoxForm" AndAlso Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType.Name = "DialogForm" AndAlso F.Visible) Then
+            ' Mono's file dialog warns, with an OK button only, when the folder it starts on does
+            ' not exist (the last folder used by any run, kept in ~/.mono): that window is not the
+            ' program's and takes no answer.
+            Dim Boutons_avertissement As New List(Of Button)
+            Chercher(Modale, Boutons_avertissement, New List(Of TextBox))
+            If Boutons_avertissement.Count = 1 Then
+                Boutons_avertissement(0).PerformClick()
+                Exit Sub
+            End If
+        End If
+        If Modale Is Fenetre_traitee OrElse Reponses.Count = 0 Then Exit Sub
+        ' A window answered is left alone while it closes. A file dialog shows the same window
+        ' again at its next use, which is then a new one to answer.
         Fenetre_traitee = Modale
+        RemoveHandler Modale.VisibleChanged, AddressOf Fenetre_cachee
         AddHandler Modale.VisibleChanged, AddressOf Fenetre_cachee
         Dim Reponse = Reponses.Dequeue()
+        ' The answer is given once this tick is over: a window it opens (a warning of the file
+        ' dialog) is then answered by the next ticks.
+        Modale.BeginInvoke(New Action(Sub() Appliquer(Modale, Reponse)))
+    End Sub
+
+    Private Sub Appliquer(Modale As Form, Reponse As Object)
         If TypeOf Reponse Is Action(Of Form) Then
             DirectCast(Reponse, Action(Of Form))(Modale)
             Exit Sub
@@ -85,12 +111,6 @@ Public Module Outils_Tests
             If Texte = "Cancel" Then
                 Modale.DialogResult = DialogResult.Cancel
             Else
-                ' The dialog opens in the folder it showed last, in any run, which may be gone: it is
-                ' taken to the folder of the (first) file answered.
-                Dim Str_fichier As String = Texte.Split(""""c).FirstOrDefault(Function(t) t.Trim <> "")
-                If Path.IsPathRooted(Str_fichier) AndAlso Directory.Exists(Path.GetDirectoryName(Str_fichier)) Then
-                    GetType(FileDialog).GetMethod("SetFileAndDirectory", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Dialogue, {Str_fichier})
-                End If
                 DirectCast(Champ(Dialogue, "fileNameComboBox"), ComboBox).Text = Texte
                 DirectCast(Champ(Dialogue, "openSaveButton"), Button).PerformClick()
             End If
@@ -112,12 +132,8 @@ Public Module Outils_Tests
         Modale.DialogResult = If(Texte = "Cancel", DialogResult.Cancel, DialogResult.OK)
     End Sub
 
-    ''' <summary>A dialog component shows the same window each time: once hidden, it may be answered again.</summary>
     Private Sub Fenetre_cachee(sender As Object, e As EventArgs)
-        If Not DirectCast(sender, Form).Visible Then
-            RemoveHandler DirectCast(sender, Form).VisibleChanged, AddressOf Fenetre_cachee
-            If sender Is Fenetre_traitee Then Fenetre_traitee = Nothing
-        End If
+        If sender Is Fenetre_traitee AndAlso Not DirectCast(sender, Form).Visible Then Fenetre_traitee = Nothing
     End Sub
 
     Private Sub Chercher(Parent As Control, Boutons As List(Of Button), Zones As List(Of TextBox))

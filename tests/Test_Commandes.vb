@@ -176,12 +176,12 @@ Public Class Test_Commandes
         ' One label per départ row holding something, at 100 times its row.
         Using db_reperes As New Database(False, False)
             db_reperes.ReadDwgFile(Str_Reperes, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
-            CollectionAssert.AreEquivalent({100.0, 200.0, 500.0}, Blocs(db_reperes, "REPERE_CABLE").Select(Function(b) b.Position.X))
+            CollectionAssert.AreEquivalent({100.0, 200.0, 500.0}, References(db_reperes, "REPERE_CABLE").Select(Function(b) b.Position.X))
         End Using
         ' The open schematic is still the one open, in memory and on disk.
         Assert.AreEqual(Str_Schema, Dessin.Filename)
-        Assert.AreEqual(1, Blocs(Dessin, "FDP_FOLIO").Count)
-        Assert.AreEqual(0, Blocs(Dessin, "REPERE_CABLE").Count)
+        Assert.AreEqual(1, References(Dessin, "FDP_FOLIO").Count)
+        Assert.AreEqual(0, References(Dessin, "REPERE_CABLE").Count)
         Assert.AreEqual(Str_Schema_avant, File.ReadAllText(Str_Schema))
     End Sub
 
@@ -223,8 +223,8 @@ Public Class Test_Commandes
 
         ' The cover page, after the last sheet, its frame taken from the library.
         Cliquer("ToolStripButton2_Click")
-        Assert.AreEqual(3370.0, Blocs(Dessin, "FDP_PDG").Single.Position.X)
-        Assert.AreEqual(9, Blocs(Dessin, "ELEM_DEPART").Count)
+        Assert.AreEqual(3370.0, References(Dessin, "FDP_PDG").Single.Position.X)
+        Assert.AreEqual(9, References(Dessin, "ELEM_DEPART").Count)
         Assert.AreEqual("Folio 000 - Page de garde", Noeuds_folios(1).Text)
 
         ' A block of another drawing, after the last sheet; a name that drawing lacks is told.
@@ -234,13 +234,13 @@ Public Class Test_Commandes
             "</Blocks><Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
         Repondre(Str_DWG, "CADRE_CLIENT")
         Cliquer("ToolStripButton_Inserer_dwg_Click")
-        Dim Cadre = Blocs(Dessin, "CADRE_CLIENT").Single
+        Dim Cadre = References(Dessin, "CADRE_CLIENT").Single
         Assert.AreEqual(6740.0, Cadre.Position.X)
         Assert.AreEqual("Armoire", Attribut(Cadre, "TITRE"))
         Repondre(Str_DWG, "INCONNU", "OK")
         Cliquer("ToolStripButton_Inserer_dwg_Click")
         Assert.AreEqual(0, Reponses_restantes)
-        Assert.AreEqual(0, Blocs(Dessin, "INCONNU").Count)
+        Assert.AreEqual(0, References(Dessin, "INCONNU").Count)
     End Sub
 
     <Test>

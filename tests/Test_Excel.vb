@@ -70,6 +70,7 @@ Public Class Test_Excel
             F.Cell(54, 2).Value = "Mono"
             F.Cell(54, 3).Value = 10
             F.Cell(54, 9).Value = "3G1.5"
+            F.Cell(54, 16).Value = "Bornes"
             F.Cell(54, 20).Value = "X1:1-3"
             F.Cell(75, 12).Value = 60
             Classeur.Save()
@@ -89,6 +90,9 @@ Public Class Test_Excel
             Lecture.Read_Schema_pour_remplir_datagridview_départ(db, Forme.DataGridView_Départs)
         End Using
         Forme.bool_modif_Datagridview = True
+        ' Open, as the New command leaves it: each folio added reads the grid back from the
+        ' drawing, which the grid's values must have reached.
+        Forme.bool_open_dwg = True
 
         Repondre("OK")
         Using My_class_excel As New Class_DRANERO_Excel
@@ -115,6 +119,7 @@ Public Class Test_Excel
         Assert.AreEqual("3G1.5", G("CABLE", 1).Value)
         Assert.AreEqual("X1:1-3", G("REPERE_RACCORDEMENT", 1).Value)
         Assert.AreEqual("PC1", G("NOM_DEPART", 2).Value)
+        Assert.AreEqual("CH1", G("NOM_DEPART", 11).Value)
 
         ' The drawing, saved and read back: the busbar of folio 1.
         db.SaveAs(Str_dessin, Teigha.DatabaseServices.DwgVersion.Current)

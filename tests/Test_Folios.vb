@@ -2,7 +2,7 @@ Imports Teigha.DatabaseServices
 Imports ZenneLin
 
 ''' <summary>
-''' Schematics made for the tests, opened through the program's own Open command, and what the
+''' Schematics made for the tests (opened with the program's Open command, Ouvrir), and what the
 ''' drawing then holds.
 ''' </summary>
 Friend Module Schemas_Tests
@@ -43,20 +43,12 @@ Friend Module Schemas_Tests
         Return Str_Path
     End Function
 
-    ''' <summary>Opens the schematic with the program's Open command, nothing left to save before.</summary>
-    Sub Ouvrir(Str_Path As String)
-        Fenetre.Bool_modification_du_dwg = False
-        Repondre(Str_Path)
-        Cliquer("OuvrirToolStripMenuItem_Click")
-        Assert.IsTrue(Fenetre.bool_open_dwg)
-    End Sub
-
     Function Dessin() As Database
         Return Champ(Fenetre, "db")
     End Function
 
     ''' <summary>The model-space references of the block, in drawing order.</summary>
-    Function Blocs(db As Database, Str_Nom As String) As List(Of BlockReference)
+    Function References(db As Database, Str_Nom As String) As List(Of BlockReference)
         Dim Liste As New List(Of BlockReference)
         Using ta As Transaction = db.TransactionManager.StartTransaction()
             Using btr As BlockTableRecord = ta.GetObject(DirectCast(db.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
@@ -94,10 +86,10 @@ Public Class Test_Folios
         Cliquer("Nouveau_FOLIO_ToolStripButton_Ajouter_Click")
 
         Dim db = Dessin()
-        CollectionAssert.AreEqual({0.0, 3370.0, 6740.0}, Blocs(db, "FDP_FOLIO").Select(Function(b) b.Position.X).OrderBy(Function(x) x))
+        CollectionAssert.AreEqual({0.0, 3370.0, 6740.0}, References(db, "FDP_FOLIO").Select(Function(b) b.Position.X).OrderBy(Function(x) x))
         ' Each new folio: its legend in column 0, its nine départs in the next columns.
-        CollectionAssert.Contains(Blocs(db, "ELEM_DEPART_LEGENDE").Select(Function(b) b.Position.X).ToList, 6740.0)
-        Dim Departs = Blocs(db, "ELEM_DEPART").Where(Function(b) b.Position.X > 6740).Select(Function(b) b.Position.X).OrderBy(Function(x) x)
+        CollectionAssert.Contains(References(db, "ELEM_DEPART_LEGENDE").Select(Function(b) b.Position.X).ToList, 6740.0)
+        Dim Departs = References(db, "ELEM_DEPART").Where(Function(b) b.Position.X > 6740).Select(Function(b) b.Position.X).OrderBy(Function(x) x)
         CollectionAssert.AreEqual(Enumerable.Range(1, 9).Select(Function(n) 6740.0 + 297 * n), Departs)
         ' The tree and the grid follow: one gray row and nine départ rows per folio.
         Assert.AreEqual(3, Noeuds_folios.Count)
@@ -109,7 +101,7 @@ Public Class Test_Folios
         ' An empty count box adds one folio.
         Fenetre.ToolStripTextBox_Nbre_folio.Text = ""
         Cliquer("Nouveau_FOLIO_ToolStripButton_Ajouter_Click")
-        Assert.AreEqual(4, Blocs(db, "FDP_FOLIO").Count)
+        Assert.AreEqual(4, References(db, "FDP_FOLIO").Count)
     End Sub
 
     <Test>
@@ -119,10 +111,10 @@ Public Class Test_Folios
         Cliquer("InsérerUnFolioCarnetDeCâbleToolStripMenuItem_Click")
 
         Dim db = Dessin()
-        Assert.AreEqual(3370.0, Blocs(db, "DRANERO_SOMMAIRE").Single.Position.X)
-        Assert.AreEqual(6740.0, Blocs(db, "DRANERO_CARNET_CABLES").Single.Position.X)
-        Assert.AreEqual(3, Blocs(db, "FDP_FOLIO").Count)
-        Assert.AreEqual(9, Blocs(db, "ELEM_DEPART").Count)
+        Assert.AreEqual(3370.0, References(db, "DRANERO_SOMMAIRE").Single.Position.X)
+        Assert.AreEqual(6740.0, References(db, "DRANERO_CARNET_CABLES").Single.Position.X)
+        Assert.AreEqual(3, References(db, "FDP_FOLIO").Count)
+        Assert.AreEqual(9, References(db, "ELEM_DEPART").Count)
         ' The new sheets are folios of the tree, with a gray row and no départ row.
         Assert.AreEqual(3, Noeuds_folios.Count)
         Assert.AreEqual(12, Fenetre.DataGridView_Départs.RowCount)
@@ -132,13 +124,13 @@ Public Class Test_Folios
     Public Sub Supprimer_le_folio_selectionne()
         Ouvrir(Schema(2))
         Dim db = Dessin()
-        Dim Handle_folio_2 As String = Blocs(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 3370).Handle.ToString
+        Dim Handle_folio_2 As String = References(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 3370).Handle.ToString
         Fenetre.TreeView_Folio.SelectedNode = Noeuds_folios(Handle_folio_2)
         Cliquer("ToolStripButton_supprimer_folio_Click")
 
-        Assert.AreEqual(0.0, Blocs(db, "FDP_FOLIO").Single.Position.X)
-        Assert.AreEqual(9, Blocs(db, "ELEM_DEPART").Count)
-        Assert.IsTrue(Blocs(db, "ELEM_DEPART").All(Function(b) b.Position.X < 2970.5))
+        Assert.AreEqual(0.0, References(db, "FDP_FOLIO").Single.Position.X)
+        Assert.AreEqual(9, References(db, "ELEM_DEPART").Count)
+        Assert.IsTrue(References(db, "ELEM_DEPART").All(Function(b) b.Position.X < 2970.5))
         Assert.AreEqual(1, Noeuds_folios.Count)
         Assert.AreEqual(10, Fenetre.DataGridView_Départs.RowCount)
         Assert.IsTrue(Fenetre.Bool_modification_du_dwg)
@@ -153,8 +145,8 @@ Public Class Test_Folios
         Fenetre.TreeView_Folio.SelectedNode = Fenetre.TreeView_Folio.Nodes("Noeud_Folios")
         Cliquer("ToolStripButton_supprimer_folio_Click")
 
-        Assert.AreEqual(2, Blocs(db, "FDP_FOLIO").Count)
-        Assert.AreEqual(18, Blocs(db, "ELEM_DEPART").Count)
+        Assert.AreEqual(2, References(db, "FDP_FOLIO").Count)
+        Assert.AreEqual(18, References(db, "ELEM_DEPART").Count)
         Assert.AreEqual(2, Noeuds_folios.Count)
         Assert.IsFalse(Fenetre.Bool_modification_du_dwg)
     End Sub
@@ -163,7 +155,7 @@ Public Class Test_Folios
     Public Sub Renommer_le_folio_selectionne()
         Ouvrir(Schema(2))
         Dim db = Dessin()
-        Dim Folio_2 = Blocs(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 3370)
+        Dim Folio_2 = References(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 3370)
         Fenetre.TreeView_Folio.SelectedNode = Noeuds_folios(Folio_2.Handle.ToString)
         ' Cancel keeps the name; a name typed in is written into the frame and shown in the tree.
         Repondre("Cancel")
@@ -175,7 +167,7 @@ Public Class Test_Folios
         Cliquer("RenomerLeFolioToolStripMenuItem_Click")
         Assert.AreEqual("Eclairage", Attribut(Folio_2, "NOMFOLIO"))
         Assert.AreEqual("Folio 002 - Eclairage", Noeuds_folios(Folio_2.Handle.ToString).Text)
-        Assert.AreEqual("Folio 1", Attribut(Blocs(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 0), "NOMFOLIO"))
+        Assert.AreEqual("Folio 1", Attribut(References(db, "FDP_FOLIO").Single(Function(b) b.Position.X = 0), "NOMFOLIO"))
         Assert.IsTrue(Fenetre.Bool_modification_du_dwg)
     End Sub
 
