@@ -261,8 +261,8 @@ Public Class Test_Commandes
         Dim Str_Schema_2 As String = Schema(2)
         Repondre("""" & Str_Schema_1 & """ """ & Str_Schema_2 & """", "OK")
         Cliquer("ImprimerPlusieursSchémasToolStripMenuItem_Click")
-        Assert.IsTrue(File.Exists(Path.ChangeExtension(Str_Schema_1, ".pdf")))
-        Assert.IsTrue(File.Exists(Path.ChangeExtension(Str_Schema_2, ".pdf")))
+        StringAssert.StartsWith("%PDF", File.ReadAllText(Path.ChangeExtension(Str_Schema_1, ".pdf")))
+        StringAssert.StartsWith("%PDF", File.ReadAllText(Path.ChangeExtension(Str_Schema_2, ".pdf")))
         Assert.AreEqual(0, Reponses_restantes)
     End Sub
 
