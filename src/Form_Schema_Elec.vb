@@ -19,13 +19,16 @@ Partial Public Class Form_Schema_Elec
 
 #Region "Mise à jour de l'indice de revision depuis excel"
     ''' <summary>
-    ''' Writes the revision grid into the drawing before the company details, then redraws.
+    ''' Writes what the workbook gave into the drawing: the revision grid, the short-circuit data, the
+    ''' company and the job details, then redraws.
     ''' </summary>
     Public Sub Valider_les_informations_depuis_excel()
         Using objet_outil_schema As New Class_Outils_Schema
             objet_outil_schema.Mise_a_jour_informations_Indice_de_revision(db, DataGridView_Indice)
+            objet_outil_schema.Mise_a_jour_informations_ICC(db, TextBox_IK1.Text, TextBox_IK2.Text, TextBox_Régime_de_neutre.Text, String.Join("\P", RichTextBox_descirption_armoire.Lines))
         End Using
         Maj_info_societe()
+        Maj_info_affaire()
 
         Dim ClientRct As Rectangle
         ClientRct = Panel1.Bounds

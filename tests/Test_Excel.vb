@@ -36,97 +36,91 @@ Public Class Test_Excel
     <Test>
     Public Sub J15_Schema_depuis_un_classeur_Excel()
         Dim Forme = Fenetre()
-        ' A workbook from the model; no spreadsheet program is there to show it, whose message
-        ' is answered.
-        Dim Form_Excel As New Form_Excel_Schema
+        Forme.Bool_modification_du_dwg = False
+        Dim Str_dessin = Path.Combine(Dossier, "Depuis Excel.dwg")
         Dim Str_classeur = Path.Combine(Dossier, "Mon schema.xlsx")
-        Repondre(Str_classeur, "OK")
-        Appeler(Form_Excel, "Button_fichier_Click", Nothing, EventArgs.Empty)
+        ' The Excel form: a workbook from the model (no spreadsheet program is there to show it,
+        ' whose message is answered), filled as a person would, chosen, then "Créer".
+        Dim Form_Excel_rempli As New Action(Of Form)(
+            Sub(F)
+                Dim Form_Excel = DirectCast(F, Form_Excel_Schema)
+                Form_Excel.Button_fichier.PerformClick()
+                Remplir_classeur(Str_classeur)
+                Form_Excel.Button1.PerformClick()
+                Form_Excel.Button_creer.PerformClick()
+            End Sub)
+        ' The new drawing's path, the form, the workbook made, its message, the workbook chosen;
+        ' then the logo step's message (no logo in the settings) and "Traitement terminé". One
+        ' answer more, which no window may take.
+        Repondre(Str_dessin, Form_Excel_rempli, Str_classeur, "OK", Str_classeur, "OK", "OK", "OK")
+        Cliquer("ToolStripButton1_Click")
+        Dim Int_restantes = Reponses_restantes()
         Oublier_reponses()
-        Assert.IsTrue(File.Exists(Str_classeur))
+        Assert.AreEqual(1, Int_restantes)
+        Assert.IsTrue(Forme.bool_open_dwg)
 
+        ' Saved, then read back through the program's Open.
+        Repondre("OK")
+        Cliquer("EnregistrerToolStripButton_Click")
+        Oublier_reponses()
+        Repondre(Str_dessin)
+        Cliquer("OuvrirToolStripButton_Click")
+        Oublier_reponses()
+
+        ' Folios 1 and 2, then the empty folio added after the last block; the new folios are
+        ' not numbered (no such switch in the workbook).
+        Assert.AreEqual({"Folio 000 - Page de garde", "Folio 001 - ", "Folio xxx - ", "Folio xxx - "}, Forme.TreeView_Folio.Nodes("Noeud_Folios").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        ' The départs with their protections; protections and terminals numbered ("Oui").
+        Dim G = Forme.DataGridView_Départs
+        Dim Colonnes = {"NOM_DEPART", "PROTECTION", "TYPE_PROTECTION", "INTENSITE", "CABLE", "REPERE", "RACCORDEMENT", "REPERE_RACCORDEMENT"}
+        Dim Depart = Function(r As Integer) Colonnes.Select(Function(c) Convert.ToString(G(c, r).Value)).ToArray()
+        Assert.AreEqual({"L1", "Disjoncteur", "Mono", "10", "3G1.5", "1Q1", "Bornes", "1 - 2"}, Depart(1))
+        Assert.AreEqual({"PC1", "Disjoncteur", "Mono", "16", "", "1Q2", "", ""}, Depart(2))
+        Assert.AreEqual("Jeux de barres : Folio 2", G("NOM_DEPART", 10).Value)
+        Assert.AreEqual({"CH1", "Disjoncteur", "Tétra", "32", "", "2Q1", "Bornes", "3 - 4 - 5 - 6"}, Depart(11))
+        Assert.AreNotEqual("", G("HANDLE_PROTECTION", 11).Value)
+        Dim Protections = XDocument.Load(Str_dessin).Descendants("BlockReference").Where(Function(B) B.Attribute("name").Value.StartsWith("AP_DISJ_"))
+        Assert.AreEqual({"1Q1", "1Q2", "2Q1"}, Protections.Select(Function(B) B.Elements("Attribute").First(Function(A) A.Attribute("tag").Value = "REPERE").Attribute("text").Value).ToArray())
+
+        ' The busbar of each folio, as its dialog reads it from the drawing.
+        For Each Folio In {(0, "JDB1"), (10, "JDB2")}
+            Dim Str_jdb = ""
+            Repondre(New Action(Of Form)(
+                Sub(F)
+                    Str_jdb = DirectCast(F, Form_JDB_Schema_Elec).TextBox_Amont_Reperer_JDB.Text
+                    DirectCast(F, Form_JDB_Schema_Elec).Button_Cancel.PerformClick()
+                End Sub))
+            Appeler(Forme, "DataGridView_Départs_CellClick", G, New DataGridViewCellEventArgs(G.Columns("DESCRIPTION").Index, Folio.Item1))
+            Oublier_reponses()
+            Assert.AreEqual(Folio.Item2, Str_jdb)
+        Next
+
+        ' The title data.
+        Assert.AreEqual({"Elec Nord", "M. Martin", "A-2024-017", "Clinique du Parc", "TGBT", "TN-S", "25"},
+                        {Forme.TextBox_nom_societe.Text, Forme.TextBox_Contact.Text, Forme.TextBox_numero_affaire.Text, Forme.TextBox_nom_client.Text, Forme.TextBox_titre_plan.Text, Forme.TextBox_Régime_de_neutre.Text, Forme.TextBox_IK1.Text})
+        Assert.AreEqual({"Armoire 1", "IP55"}, Forme.RichTextBox_descirption_armoire.Lines)
+        Assert.AreEqual({"12/03/2024", "JD"}, {Forme.DataGridView_Indice("Column_Date", 0).Value, Forme.DataGridView_Indice("Column_Dessiné", 0).Value})
+    End Sub
+
+    ''' <summary>
+    ''' Two folio blocks of the workbook, 21 rows apart, each with its incoming busbar; company,
+    ''' job, revision A and electrical data; terminals and protections to be numbered.
+    ''' </summary>
+    Private Sub Remplir_classeur(Str_classeur As String)
         Using Classeur As New XLWorkbook(Str_classeur)
             Dim F = Classeur.Worksheet(1)
-            F.Cell(18, 8).Value = "Elec Nord"
-            F.Cell(21, 8).Value = "M. Martin"
-            F.Cell(28, 3).Value = "A-2024-017"
-            F.Cell(29, 3).Value = "Clinique du Parc"
-            F.Cell(28, 8).Value = "TGBT"
-            F.Cell(28, 13).Value = "12/03/2024"
-            F.Cell(30, 13).Value = "JD"
-            F.Cell(38, 3).Value = "TN-S"
-            F.Cell(38, 8).Value = 25
-            F.Cell(40, 3).Value = "Armoire 1#IP55"
-            F.Cell(38, 19).Value = "Oui"
-            F.Cell(47, 1).Value = "Tri"
-            F.Cell(47, 2).Value = "Amont Arrivee"
-            F.Cell(47, 11).Value = "JDB1"
-            ' Folio 1: two départs; folio 2: one, which reaches the grid once the creation inserts
-            ' the folio (Création_folios_ou_pdg_ou_sommaire_ou_carnet_cables).
-            F.Cell(54, 7).Value = "L1"
-            F.Cell(55, 7).Value = "PC1"
-            F.Cell(75, 7).Value = "CH1"
-            F.Cell(54, 1).Value = "Disjoncteur"
-            F.Cell(54, 2).Value = "Mono"
-            F.Cell(54, 3).Value = 10
-            F.Cell(54, 9).Value = "3G1.5"
-            F.Cell(54, 16).Value = "Bornes"
-            F.Cell(54, 20).Value = "X1:1-3"
-            F.Cell(75, 12).Value = 60
+            For Each Cellule In {(18, 8, "Elec Nord"), (21, 8, "M. Martin"), (28, 3, "A-2024-017"), (29, 3, "Clinique du Parc"),
+                                 (28, 8, "TGBT"), (28, 13, "12/03/2024"), (30, 13, "JD"), (38, 3, "TN-S"), (38, 8, "25"),
+                                 (40, 3, "Armoire 1#IP55"), (38, 19, "Oui"), (39, 19, "Oui"),
+                                 (47, 1, "Tri"), (47, 2, "Amont Arrivee"), (47, 11, "JDB1"),
+                                 (54, 1, "Disjoncteur"), (54, 2, "Mono"), (54, 3, "10"), (54, 7, "L1"), (54, 9, "3G1.5"), (54, 16, "Bornes"),
+                                 (55, 1, "Disjoncteur"), (55, 2, "Mono"), (55, 3, "16"), (55, 7, "PC1"),
+                                 (68, 1, "Tri"), (68, 2, "Amont Arrivee"), (68, 11, "JDB2"),
+                                 (75, 1, "Disjoncteur"), (75, 2, "Tétra"), (75, 3, "32"), (75, 7, "CH1"), (75, 16, "Bornes")}
+                F.Cell(Cellule.Item1, Cellule.Item2).Value = Cellule.Item3
+            Next
             Classeur.Save()
         End Using
-        ' The workbook chosen in the Excel form.
-        Repondre(Str_classeur)
-        Appeler(Form_Excel, "Button1_Click", Nothing, EventArgs.Empty)
-        Assert.AreEqual(Str_classeur, Form_Excel.TextBox_fil_excel.Text)
-
-        ' The drawing the creation starts from, as a new schematic gets it: the model, and the
-        ' départ grid read from it.
-        Dim Str_dessin = Path.Combine(Dossier, "Depuis Excel.dwg")
-        File.Copy(New Class_Logiciel_DRANERO_Applicad().Path_Schema_Elec_Modele_Dwg(), Str_dessin)
-        Dim db = Dessin_courant(Str_dessin)
-        Forme.bool_modif_Datagridview = False
-        Using Lecture As New Class_Read_Save_Schema
-            Lecture.Read_Schema_pour_remplir_datagridview_départ(db, Forme.DataGridView_Départs)
-        End Using
-        Forme.bool_modif_Datagridview = True
-        ' Open, as the New command leaves it: each folio added reads the grid back from the
-        ' drawing, which the grid's values must have reached.
-        Forme.bool_open_dwg = True
-
-        Repondre("OK")
-        Using My_class_excel As New Class_DRANERO_Excel
-            My_class_excel.Open_excel_schema(Form_Excel.TextBox_fil_excel.Text)
-            Forme.Schema_depuis_dans_excel(My_class_excel)
-        End Using
-        Oublier_reponses()
-
-        Assert.AreEqual("Elec Nord", Forme.TextBox_nom_societe.Text)
-        Assert.AreEqual("M. Martin", Forme.TextBox_Contact.Text)
-        Assert.AreEqual("A-2024-017", Forme.TextBox_numero_affaire.Text)
-        Assert.AreEqual("Clinique du Parc", Forme.TextBox_nom_client.Text)
-        Assert.AreEqual("TGBT", Forme.TextBox_titre_plan.Text)
-        Assert.AreEqual("12/03/2024", Forme.DataGridView_Indice("Column_Date", 0).Value)
-        Assert.AreEqual("JD", Forme.DataGridView_Indice("Column_Dessiné", 0).Value)
-        Assert.AreEqual("TN-S", Forme.TextBox_Régime_de_neutre.Text)
-        Assert.AreEqual("25", Forme.TextBox_IK1.Text)
-        Assert.AreEqual({"Armoire 1", "IP55"}, Forme.RichTextBox_descirption_armoire.Lines)
-        Dim G = Forme.DataGridView_Départs
-        Assert.AreEqual("L1", G("NOM_DEPART", 1).Value)
-        Assert.AreEqual("Disjoncteur", G("PROTECTION", 1).Value)
-        Assert.AreEqual("Mono", G("TYPE_PROTECTION", 1).Value)
-        Assert.AreEqual("10", G("INTENSITE", 1).Value)
-        Assert.AreEqual("3G1.5", G("CABLE", 1).Value)
-        Assert.AreEqual("X1:1-3", G("REPERE_RACCORDEMENT", 1).Value)
-        Assert.AreEqual("PC1", G("NOM_DEPART", 2).Value)
-        Assert.AreEqual("CH1", G("NOM_DEPART", 11).Value)
-
-        ' The drawing, saved and read back: the busbar of folio 1.
-        db.SaveAs(Str_dessin, Teigha.DatabaseServices.DwgVersion.Current)
-        Dim Dessin = XDocument.Load(Str_dessin)
-        Dim Jdb = Dessin.Descendants("BlockReference").Where(Function(B) B.Attribute("name").Value = "JDB_AMONT_ARRIVEE_3").ToList()
-        Assert.AreEqual(1, Jdb.Count)
-        Assert.IsTrue(Jdb(0).Elements("Attribute").Any(Function(A) A.Attribute("text").Value = "JDB1"))
     End Sub
 
     <Test>
