@@ -42,6 +42,8 @@ Public Class Test_Donnees
         Dim Noms As New Dictionary(Of String, String())
         Using BD As New Class_BD_Schema
             Dim Departs As DataGridView = Fenetre().DataGridView_Départs
+            ' The single-line option adds the type "Unifilaire" to the grid's choices.
+            Cliquer("UnifilaireOuMultifilaireToolStripMenuItem1_Click")
             Noms_protection(BD, Departs, Noms)
             For Each Str_Type In Choix(Departs, "TYPE_PROTECTION")
                 For Each Str_Element In Choix(Departs, "APRES_PROT")
@@ -63,9 +65,10 @@ Public Class Test_Donnees
                 Next
             End Using
         End Using
+        Cliquer("UnifilaireOuMultifilaireToolStripMenuItem1_Click")
         ' An empty choice builds no name and inserts nothing.
         Noms.Remove("")
-        Assert.AreEqual(262, Noms.Count)
+        Assert.AreEqual(305, Noms.Count)
 
         Dim Manquants As New List(Of String)
         Using db As New Database(True, True)
