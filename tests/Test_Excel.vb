@@ -37,6 +37,8 @@ Public Class Test_Excel
     Public Sub J15_Schema_depuis_un_classeur_Excel()
         Dim Forme = Fenetre()
         Forme.Bool_modification_du_dwg = False
+        ' No logo in the settings, as by default.
+        Call New Class_Fichier_Ini().Function_Write_Valeur_Fichier_INI_XML("SOCIETE", "INFO-LOGO", "")
         Dim Str_dessin = Path.Combine(Dossier, "Depuis Excel.dwg")
         Dim Str_classeur = Path.Combine(Dossier, "Mon schema.xlsx")
         ' The Excel form: a workbook from the model (no spreadsheet program is there to show it,
@@ -44,13 +46,18 @@ Public Class Test_Excel
         Dim Form_Excel_rempli As New Action(Of Form)(
             Sub(F)
                 Dim Form_Excel = DirectCast(F, Form_Excel_Schema)
-                Form_Excel.Button_fichier.PerformClick()
-                Remplir_classeur(Str_classeur)
-                Form_Excel.Button1.PerformClick()
-                Form_Excel.Button_creer.PerformClick()
+                Try
+                    Form_Excel.Button_fichier.PerformClick()
+                    Remplir_classeur(Str_classeur)
+                    Form_Excel.Button1.PerformClick()
+                    Form_Excel.Button_creer.PerformClick()
+                Finally
+                    ' A form left open by a fault is closed: the test fails instead of waiting.
+                    If Form_Excel.DialogResult <> DialogResult.OK Then Form_Excel.Close()
+                End Try
             End Sub)
         ' The new drawing's path, the form, the workbook made, its message, the workbook chosen;
-        ' then the logo step's message (no logo in the settings) and "Traitement terminé". One
+        ' then the logo step's error (no image at an empty path) and "Traitement terminé". One
         ' answer more, which no window may take.
         Repondre(Str_dessin, Form_Excel_rempli, Str_classeur, "OK", Str_classeur, "OK", "OK", "OK")
         Cliquer("ToolStripButton1_Click")
@@ -117,7 +124,12 @@ Public Class Test_Excel
                                  (55, 1, "Disjoncteur"), (55, 2, "Mono"), (55, 3, "16"), (55, 7, "PC1"),
                                  (68, 1, "Tri"), (68, 2, "Amont Arrivee"), (68, 11, "JDB2"),
                                  (75, 1, "Disjoncteur"), (75, 2, "Tétra"), (75, 3, "32"), (75, 7, "CH1"), (75, 16, "Bornes")}
-                F.Cell(Cellule.Item1, Cellule.Item2).Value = Cellule.Item3
+                ' A number typed in a cell is kept as a number.
+                If IsNumeric(Cellule.Item3) Then
+                    F.Cell(Cellule.Item1, Cellule.Item2).Value = CDbl(Cellule.Item3)
+                Else
+                    F.Cell(Cellule.Item1, Cellule.Item2).Value = Cellule.Item3
+                End If
             Next
             Classeur.Save()
         End Using
