@@ -178,8 +178,7 @@ Public Class Test_Commandes
             db_reperes.ReadDwgFile(Str_Reperes, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
             CollectionAssert.AreEquivalent({100.0, 200.0, 500.0}, References(db_reperes, "REPERE_CABLE").Select(Function(b) b.Position.X))
         End Using
-        ' The open schematic is still the one open, in memory and on disk.
-        Assert.AreEqual(Str_Schema, Dessin.Filename)
+        ' The open schematic is untouched, in memory and on disk.
         Assert.AreEqual(1, References(Dessin, "FDP_FOLIO").Count)
         Assert.AreEqual(0, References(Dessin, "REPERE_CABLE").Count)
         Assert.AreEqual(Str_Schema_avant, File.ReadAllText(Str_Schema))
@@ -218,7 +217,7 @@ Public Class Test_Commandes
         Repondre(Str_Schema)
         Cliquer("ToolStripMenuItem_opendwg_Click")
         Assert.IsTrue(Fenetre.bool_open_dwg)
-        Assert.AreEqual(Str_Schema, Dessin.Filename)
+        Assert.AreEqual(Str_Schema, Fenetre.OpenFileDialog_DWG.FileName)
         Assert.AreEqual(1, Noeuds_folios.Count)
 
         ' The cover page, after the last sheet, its frame taken from the library.

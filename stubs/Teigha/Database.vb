@@ -14,7 +14,6 @@
 '                         New Database(True, True) builds a blank drawing: model space and a
 '                           "Model" layout. New Database(False, False) is empty, for ReadDwgFile.
 '                         SaveAs(path As String, version As DwgVersion)
-'                         Filename As String (the path last read or saved, "" before)
 '                         ViewCenter As Point2d, ViewHeight As Double (the view saved in the
 '                           drawing; a new drawing has centre 0,0 and height 1)
 '   OpenMode            ForRead, ForWrite (modes are accepted but not enforced)
@@ -131,7 +130,7 @@ Namespace Teigha.DatabaseServices
             _store.Filename = fileName
         End Sub
 
-        Public ReadOnly Property Filename As String
+        Friend ReadOnly Property Filename As String
             Get
                 Return _store.Filename
             End Get

@@ -2,7 +2,7 @@
 ' It does not do: vectors, matrices or any geometry beyond holding coordinates.
 '
 ' Public surface in this file:
-'   Point3d   New(x, y, z), X, Y, Z, Coordinate(index), default Item(index)
+'   Point3d   New(x, y, z), X, Y, Coordinate(index), default Item(index)
 '   Point2d   New(), New(x, y), X, Y
 Namespace Teigha.Geometry
 
@@ -30,7 +30,7 @@ Namespace Teigha.Geometry
             End Get
         End Property
 
-        Public ReadOnly Property Z As Double
+        Friend ReadOnly Property Z As Double
             Get
                 Return _z
             End Get

@@ -7,7 +7,6 @@
 '                      names, entries come in tab order, "Model" first)
 '   DBDictionaryEntry  Key, Value
 '   Layout             BlockTableRecordId.
-'                      Added: LayoutName As String, TabOrder As Integer
 '   Viewport           Locked, ViewCenter, Width, Height, CustomScale (ViewCenter and CustomScale
 '                      throw on a locked viewport)
 '   LayoutManager      RenameLayout, DeleteLayout, CopyLayout.
@@ -99,14 +98,14 @@ Namespace Teigha.DatabaseServices
             _blockTableRecordId = blockTableRecordId
         End Sub
 
-        Public ReadOnly Property LayoutName As String
+        Friend ReadOnly Property LayoutName As String
             Get
                 Return _layoutName
             End Get
         End Property
 
         ''' <summary>Position of the tab: 0 for "Model", then 1, 2… without gaps.</summary>
-        Public ReadOnly Property TabOrder As Integer
+        Friend ReadOnly Property TabOrder As Integer
             Get
                 Return _tabOrder
             End Get
