@@ -254,12 +254,30 @@ Public Class Class_DRANERO_Teigha
 
     ''' <summary>
     ''' Inserts the block, already defined in the drawing, into model space at (X, Y) with the
-    ''' attributes of its definition. The last two arguments are not used: the only call passes
-    ''' Nothing for both.
+    ''' attributes of its definition; each attribute whose tag is in Str_Attributs then reads the
+    ''' value beside it in Str_Valeurs, the others keep their default.
     ''' </summary>
-    Public Sub Insertion_Bloc_Model_Space(db As Database, Str_Nom_bloc As String, X As Double, Y As Double, Str_Attributs As Object, Str_Valeurs As Object)
+    Public Sub Insertion_Bloc_Model_Space(db As Database, Str_Nom_bloc As String, X As Double, Y As Double, Str_Attributs As String(), Str_Valeurs As String())
+        Dim Str_Handle As String = ""
         Using Insertion As New Class_Insertion_Modification_Schema
-            Insertion.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, New Point3d(X, Y, 0))
+            Insertion.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, New Point3d(X, Y, 0), Str_Handle)
+        End Using
+        Using ta As Transaction = db.TransactionManager.StartTransaction()
+            Using btr As BlockTableRecord = ta.GetObject(DirectCast(db.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                For Each ObjId As ObjectId In btr
+                    If ObjId.Handle.ToString = Str_Handle Then
+                        Using Ref As BlockReference = ta.GetObject(ObjId, OpenMode.ForWrite)
+                            For i = 0 To Ref.AttributeCollection.Count - 1
+                                Using Attribut As AttributeReference = ta.GetObject(Ref.AttributeCollection.Item(i), OpenMode.ForWrite)
+                                    Dim Int_index As Integer = Array.IndexOf(Str_Attributs, Attribut.Tag)
+                                    If Int_index >= 0 Then Attribut.TextString = Str_Valeurs(Int_index)
+                                End Using
+                            Next
+                        End Using
+                    End If
+                Next
+            End Using
+            ta.Commit()
         End Using
     End Sub
 #End Region

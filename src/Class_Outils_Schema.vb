@@ -86,10 +86,15 @@ Public Class Class_Outils_Schema
                             ' fields holds text.
                             If Not MyDatagridview.Item("NOM_DEPART", i).Value = "" Or Not MyDatagridview.Item("DESCRIPTION", i).Value = "" Or Not MyDatagridview.Item("TYPE_CABLE", i).Value = "" Or Not MyDatagridview.Item("CABLE", i).Value = "" Or Not MyDatagridview.Item("LONGUEUR", i).Value = "" Or Not MyDatagridview.Item("REPERE", i).Value = "" Or Not MyDatagridview.Item("REPERE_RACCORDEMENT", i).Value = "" Then
                                 Using myTr As New Class_DRANERO_Teigha
+                                    ' The row's values, under the names of their columns.
+                                    Dim Str_Colonnes As New List(Of String), Str_Valeurs As New List(Of String)
+                                    For Each Colonne As DataGridViewColumn In MyDatagridview.Columns
+                                        Str_Colonnes.Add(Colonne.Name) : Str_Valeurs.Add(CStr(MyDatagridview.Item(Colonne.Index, i).Value))
+                                    Next
 
                                     ' X is the grid row index times 100, so skipped rows leave
                                     ' 100-unit gaps. For example, row 3 goes to X = 300.
-                                    myTr.Insertion_Bloc_Model_Space(db2, Str_Nom_bloc, i * 100, 0, Nothing, Nothing)
+                                    myTr.Insertion_Bloc_Model_Space(db2, Str_Nom_bloc, i * 100, 0, Str_Colonnes.ToArray, Str_Valeurs.ToArray)
                                 End Using
                                 index = index + 1
                             End If

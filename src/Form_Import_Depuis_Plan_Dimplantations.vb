@@ -112,9 +112,12 @@ Public Class Form_Import_Depuis_Plan_Dimplantations
 
     Private Sub Button_Importer_Click(sender As Object, e As EventArgs) Handles Button_Importer.Click
         DataGridView_Plan.EndEdit()
-        Using Class_Outils_Schema As New Class_Outils_Schema
-            Class_Outils_Schema.Importation_depart_depuis_paln(Form_Schema_Elec.DataGridView_Départs, DataGridView_Plan)
-        End Using
+        ' The import starts at the selected départ: with none selected, nothing is imported.
+        If Form_Schema_Elec.DataGridView_Départs.SelectedCells.Count > 0 Then
+            Using Class_Outils_Schema As New Class_Outils_Schema
+                Class_Outils_Schema.Importation_depart_depuis_paln(Form_Schema_Elec.DataGridView_Départs, DataGridView_Plan)
+            End Using
+        End If
         Verification_départ_importe(Form_Schema_Elec.DataGridView_Départs)
     End Sub
 

@@ -104,7 +104,7 @@ Public Class Form_JDB_Schema_Elec
         If Me.bool_form_open Then
             Me.Bool_modification_JDB_Aval_Symbole_JDB = True
             If Me.ComboBox_JDB_Aval_Element_Apres_Prot.Text = "" Then
-                If Me.ComboBox_JDB_Aval_Element_Apres_Prot.Text = "Aval Remontee protection" Then
+                If Me.ComboBox_JDB_Aval_Symbole_JDB.Text <> "Aval Remontee protection" Then
                     Me.ComboBox_JDB_Aval_Element_Apres_Prot.Text = "Aucun"
                 End If
             End If

@@ -440,15 +440,16 @@ Partial Public Class Form_Schema_Elec
     End Sub
 
     ''' <summary>
-    ''' Maps free text to a protection type by substring search on the upper-cased text; the first
-    ''' match wins in the order MONO, TETRA, TRI, UNI. "Départ mono 16A" gives "Mono"; "MONO/TRI"
-    ''' also gives "Mono"; "Tétra" written with an accent does not contain "TETRA" and falls
-    ''' through; text with no keyword gives "".
+    ''' Maps free text to a protection type by substring search on the upper-cased text without
+    ''' accents; the first match wins in the order MONO, TETRA, TRI, UNI. "Départ mono 16A" gives
+    ''' "Mono"; "MONO/TRI" also gives "Mono"; "Tétra 32A" gives "Tétra"; text with no keyword
+    ''' gives "".
     ''' </summary>
     Public Function Mise_en_forme_Commentaire_pour_verif(Str_description As String) As String
         If Str_description = Nothing Then
             Str_description = ""
         End If
+        Str_description = RemoveDiacritics(Str_description)
         Dim Str_type_protection As String = ""
         ' InStr is 1-based and returns 0 when the keyword is absent.
         If InStr(Str_description.ToUpper, "MONO") <> 0 Then

@@ -74,9 +74,9 @@ Partial Public Class Form_Schema_Elec
     End Sub
 
     ''' <summary>
-    ''' Puts a block of another drawing after the last sheet: the block named (the file's name is
-    ''' offered) is read from that drawing, replacing a definition of the same name, as the
-    ''' company's own block of the cable labels is.
+    ''' Puts a block of another drawing on a new folio after the last sheet: the block named (the
+    ''' file's name is offered) is read from that drawing, replacing a definition of the same name,
+    ''' as the company's own block of the cable labels is.
     ''' </summary>
     Private Sub ToolStripButton_Inserer_dwg_Click(sender As Object, e As EventArgs) Handles ToolStripButton_Inserer_dwg.Click
         If bool_open_dwg = True Then
@@ -91,11 +91,12 @@ Partial Public Class Form_Schema_Elec
                             Class_outil_schema.Importatiion_BLoc(db, OpenFileDialog_Inserer.FileName, Str_Nom_bloc)
                         End Using
                         Using Class_BD_Schema As New Class_BD_Schema
+                            Dim Point_folio = Class_BD_Schema.Point_3D_Insertion_Nouveau_Folio(db)
+                            Création_folios_ou_pdg_ou_sommaire_ou_carnet_cables(Class_Outils_Schema.Type_element_a_reperer.Folios, 1)
                             Using Class_Insertion As New Class_Insertion_Modification_Schema
-                                Class_Insertion.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, Class_BD_Schema.Point_3D_Insertion_Nouveau_Folio(db))
+                                Class_Insertion.Insertion_Bloc_Model_Space(db, Str_Nom_bloc, Point_folio)
                             End Using
                         End Using
-                        Mise_a_jour_folios_et_departs()
                     Catch ex As Teigha.Runtime.Exception
                         MsgBox(My.Resources.Erreur & ex.Message, MsgBoxStyle.Critical, "DRANERO-BrasaNix")
                     End Try
@@ -176,10 +177,14 @@ Partial Public Class Form_Schema_Elec
         End If
     End Sub
 
-    ''' <summary>The check button of the tools tab runs the description/type check, switching it on.</summary>
+    ''' <summary>
+    ''' The check button of the tools tab runs the description/type check again, switching it on:
+    ''' unchecking the menu item first gives the marks of an earlier run their colour back.
+    ''' </summary>
     Private Sub Button_verif_NC_Click(sender As Object, e As EventArgs) Handles Button_verif_NC.Click
         ToolStripMenuItem_Descrption_Type_Verif.Checked = True
-        Verifier_description_egale_type(True)
+        ToolStripMenuItem_Descrption_Type_Verif_Click(sender, e)
+        ToolStripMenuItem_Descrption_Type_Verif_Click(sender, e)
     End Sub
 
     ''' <summary>The option that the drop on the départ grid reads to fill a standard protection.</summary>

@@ -59,11 +59,13 @@ Public Class Test_Commandes
         Ouvrir(Schema(1))
         Remplir(1, "TYPE_PROTECTION", "Mono", "COMMENTAIRE", "Tri 32A")
         Remplir(2, "TYPE_PROTECTION", "Tri", "COMMENTAIRE", "tri")
+        Remplir(3, "TYPE_PROTECTION", "Tétra", "COMMENTAIRE", "Tétra 32A")
         Repondre("OK")
         Cliquer("ToolStripMenuItem_Descrption_Type_Verif_Click")
         Assert.IsTrue(Fenetre.ToolStripMenuItem_Descrption_Type_Verif.Checked)
         Assert.AreEqual(Color.LightCoral, Departs.Item("TYPE_PROTECTION", 1).Style.BackColor)
         Assert.AreNotEqual(Color.LightCoral, Departs.Item("TYPE_PROTECTION", 2).Style.BackColor)
+        Assert.AreNotEqual(Color.LightCoral, Departs.Item("TYPE_PROTECTION", 3).Style.BackColor)
         Assert.AreEqual(0, Reponses_restantes)
 
         ' Unchecking gives the marked cell its row's colour back.
@@ -76,6 +78,14 @@ Public Class Test_Commandes
         Cliquer("Button_verif_NC_Click")
         Assert.IsTrue(Fenetre.ToolStripMenuItem_Descrption_Type_Verif.Checked)
         Assert.AreEqual(Color.LightCoral, Departs.Item("TYPE_PROTECTION", 1).Style.BackColor)
+
+        ' Corrected, then checked again from the tools tab: no mark is left.
+        Remplir(1, "COMMENTAIRE", "Mono 16A")
+        Repondre("OK")
+        Cliquer("Button_verif_NC_Click")
+        Assert.IsTrue(Fenetre.ToolStripMenuItem_Descrption_Type_Verif.Checked)
+        Assert.AreEqual(Departs.Item("DESCRIPTION", 1).Style.BackColor, Departs.Item("TYPE_PROTECTION", 1).Style.BackColor)
+        Assert.AreEqual(0, Reponses_restantes)
         Cliquer("ToolStripMenuItem_Descrption_Type_Verif_Click")
     End Sub
 
@@ -111,8 +121,11 @@ Public Class Test_Commandes
         Assert.AreEqual("Disjoncteur", Departs.Item("PROTECTION", 1).Value)
         Assert.AreEqual(Color.LightGreen, Plan.Rows(0).DefaultCellStyle.BackColor)
 
-        ' C2 checked and imported from the selected départ on.
+        ' C2 checked: with no départ selected nothing is imported, then from the selected one on.
         Plan.Item("Column_CheckBox", 1).Value = True
+        Departs.ClearSelection()
+        Appeler(Form_Import, "Button_Importer_Click", Nothing, EventArgs.Empty)
+        Assert.IsNull(Departs.Item("NOM_DEPART", 2).Value)
         Departs.CurrentCell = Departs.Item("NOM_DEPART", 2)
         Appeler(Form_Import, "Button_Importer_Click", Nothing, EventArgs.Empty)
         Assert.AreEqual("C2", Departs.Item("NOM_DEPART", 2).Value)
@@ -177,6 +190,10 @@ Public Class Test_Commandes
         Using db_reperes As New Database(False, False)
             db_reperes.ReadDwgFile(Str_Reperes, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
             CollectionAssert.AreEquivalent({100.0, 200.0, 500.0}, References(db_reperes, "REPERE_CABLE").Select(Function(b) b.Position.X))
+            ' Each label reads its row's values.
+            Dim Repere_D2 = References(db_reperes, "REPERE_CABLE").Single(Function(b) b.Position.X = 200)
+            Assert.AreEqual("D2", Attribut(Repere_D2, "NOM_DEPART"))
+            Assert.AreEqual("3G2.5", Attribut(Repere_D2, "CABLE"))
         End Using
         ' The open schematic is untouched, in memory and on disk.
         Assert.AreEqual(1, References(Dessin, "FDP_FOLIO").Count)
@@ -231,15 +248,19 @@ Public Class Test_Commandes
         File.WriteAllText(Str_DWG, "<Drawing version=""1""><Blocks><Block name=""*Model_Space"" />" &
             "<Block name=""CADRE_CLIENT"" maxX=""2970"" maxY=""2100""><AttributeDefinition tag=""TITRE"" text=""Armoire"" /></Block>" &
             "</Blocks><Layouts><Layout name=""Model"" tabOrder=""0"" block=""*Model_Space"" /></Layouts></Drawing>")
-        Repondre(Str_DWG, "CADRE_CLIENT")
+        Repondre(Str_DWG, "CADRE_CLIENT", Str_DWG, "CADRE_CLIENT")
         Cliquer("ToolStripButton_Inserer_dwg_Click")
-        Dim Cadre = References(Dessin, "CADRE_CLIENT").Single
-        Assert.AreEqual(6740.0, Cadre.Position.X)
-        Assert.AreEqual("Armoire", Attribut(Cadre, "TITRE"))
+        Cliquer("ToolStripButton_Inserer_dwg_Click")
+        ' Each on a new folio of its own, which the tree lists.
+        CollectionAssert.AreEqual({6740.0, 10110.0}, References(Dessin, "CADRE_CLIENT").Select(Function(b) b.Position.X))
+        CollectionAssert.AreEqual({0.0, 6740.0, 10110.0}, References(Dessin, "FDP_FOLIO").Select(Function(b) b.Position.X).OrderBy(Function(x) x))
+        Assert.AreEqual(4, Noeuds_folios.Count)
+        Assert.AreEqual("Armoire", Attribut(References(Dessin, "CADRE_CLIENT")(0), "TITRE"))
         Repondre(Str_DWG, "INCONNU", "OK")
         Cliquer("ToolStripButton_Inserer_dwg_Click")
         Assert.AreEqual(0, Reponses_restantes)
         Assert.AreEqual(0, References(Dessin, "INCONNU").Count)
+        Assert.AreEqual(4, Noeuds_folios.Count)
     End Sub
 
     <Test>

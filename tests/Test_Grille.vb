@@ -132,10 +132,11 @@ Public Class Test_Grille
                             F.Button_OK.PerformClick()
                         End Sub)
         Enregistrer_et_rouvrir()
-        ' Read back, then the downstream symbol alone is changed.
+        ' Read back, then the downstream symbol is changed with its element emptied: "Aucun" by default.
         Dim Str_lu As String = ""
         Dialogue_JDB(1, Sub(F)
                             Str_lu = Lire_JDB(F)
+                            F.ComboBox_JDB_Aval_Element_Apres_Prot.Text = ""
                             F.ComboBox_JDB_Aval_Symbole_JDB.Text = "Aval Continuite"
                             F.Button_OK.PerformClick()
                         End Sub)
@@ -154,7 +155,7 @@ Public Class Test_Grille
                             Str_lu = Lire_JDB(F)
                             F.Button_Cancel.PerformClick()
                         End Sub)
-        Assert.AreEqual("Tri|Amont Depart|Contacteur|KM0|F0|JDB1|F2|Tri|Aval Continuite|Voyant|H1|A1|JDB1.1|D1|Tri|Interrupteur|Q0|63A|Contact NO|NO0|General Sur JDB", Str_lu)
+        Assert.AreEqual("Tri|Amont Depart|Contacteur|KM0|F0|JDB1|F2|Tri|Aval Continuite|Aucun|H1|A1|JDB1.1|D1|Tri|Interrupteur|Q0|63A|Contact NO|NO0|General Sur JDB", Str_lu)
     End Sub
 
     Private Sub Selectionner(G As DataGridView, Int_rangee As Integer, ParamArray Colonnes() As String)
