@@ -86,6 +86,8 @@ Public Class Class_Outils
         For Each MyCellule As DataGridViewCell In MyDatagridview.SelectedCells
             If Bool_cellule_modifiable(MyCellule) Then MyCellule.Value = ""
         Next
+        ' The cell being edited takes the new value, as in Coller_Datagridview.
+        MyDatagridview.RefreshEdit()
     End Sub
 
     ''' <summary>
@@ -187,6 +189,9 @@ Public Class Class_Outils
                 End If
             End If
         Next
+        ' A current cell in edit mode (Mono opens one on the keystroke) takes the new value, so
+        ' ending the edit does not write the old text back.
+        MyDatagridview.RefreshEdit()
     End Sub
 
     ''' <summary>

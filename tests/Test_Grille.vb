@@ -204,8 +204,11 @@ Public Class Test_Grille
         Cliquer("CollerToolStripMenuItem_Click")
         Selectionner(G, r + 3, "NOM_DEPART")
         Cliquer("CopierToolStripMenuItem_Click")
-        Selectionner(G, r + 4, "NOM_DEPART")
+        ' Mono opens an edit of the current cell on the keystroke itself: what is pasted stays when it ends.
+        G.CurrentCell = G("NOM_DEPART", r + 4)
+        G.BeginEdit(False)
         Touche("DataGridView_Départs_KeyPress", G, Chr(22))
+        G.EndEdit()
         Enregistrer_et_rouvrir()
         Dim Colonnes = {"NOM_DEPART", "DESCRIPTION", "TYPE_PROTECTION", "PROTECTION", "REPERE", "RACCORDEMENT", "REPERE_RACCORDEMENT"}
         Assert.AreEqual({"D102|Prises|Mono|Disjoncteur|Q101|Bornes|X101", "||||||", "D102||Mono|Disjoncteur|Q101|Bornes|X101", "D102|Prises|||||", "D102|Prises|||||"},
