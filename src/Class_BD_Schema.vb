@@ -891,10 +891,10 @@ Fin_de_fonction:
         If type_protection = "Tétra" Then Str_chiffre = "4"
         If type_protection = "Tri" Then Str_chiffre = "3"
         If type_protection = "Uni+Neutre" Then Str_chiffre = "1"
-        ' Tri TNC-TNS gives suffix 5, but Bool_test_bloc_RACCORDEMENT only lists suffixes 0 to 4,
-        ' so a name built for that type is not recognised there. Example: ("Bornes + BAES", "Tri")
+        ' Tri TNC-TNS maps to 4, as for accessories and upstream connections:
+        ' Bool_test_bloc_RACCORDEMENT lists suffixes 0 to 4. Example: ("Bornes + BAES", "Tri")
         ' gives "RAC_BORNES_+_BAES_3".
-        If type_protection = "Tri TNC-TNS" Then Str_chiffre = "5"
+        If type_protection = "Tri TNC-TNS" Then Str_chiffre = "4"
         If type_protection = "Unifilaire" Then Str_chiffre = "0"
         If Str_chiffre = "" Then
             Str_Nom_bloc_RACCORDEMENT = ""
@@ -939,7 +939,7 @@ Fin_de_fonction:
         If type_protection = "Tétra" Then Str_chiffre = "4"
         If type_protection = "Tri" Then Str_chiffre = "3"
         If type_protection = "Uni+Neutre" Then Str_chiffre = "1"
-        ' Tri TNC-TNS maps to 4 here, while the protection and connection builders use 5.
+        ' Tri TNC-TNS maps to 4 here, while the protection builder uses 5.
         ' Accessory names for that type therefore end in _4.
         If type_protection = "Tri TNC-TNS" Then Str_chiffre = "4"
         If type_protection = "Unifilaire" Then Str_chiffre = "0"

@@ -73,7 +73,7 @@ Public Class Class_Insertion_Modification_Schema
     End Sub
     ''' <summary>
     ''' Str_Handle is written before the commit. If a later step throws, the transaction is dropped
-    ''' and the handle names no object in DB.
+    ''' and Str_Handle is emptied, since it would name no object in DB.
     ''' </summary>
     Public Sub Insertion_Bloc_Model_Space(ByRef DB As Database, Str_nom_bloc As String, ByVal ptIns As Point3d, Optional ByRef Str_Handle As String = "")
         Importations_Bloc(DB, Str_nom_bloc)
@@ -107,6 +107,7 @@ Public Class Class_Insertion_Modification_Schema
                 transaction.Commit()
             End Using
         Catch ex As System.Exception
+            Str_Handle = ""
             Exit Sub
         End Try
     End Sub

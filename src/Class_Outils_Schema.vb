@@ -1270,9 +1270,6 @@ Public Class Class_Outils_Schema
                                                                         End If
                                                                     End Using
                                                                 Next
-
-                                                                'Finish the transaction
-                                                                myTr.Commit()
                                                             End Using
                                                         End If
                                                     End If
@@ -1334,8 +1331,6 @@ Public Class Class_Outils_Schema
                                                         obj_Attributeref.TextString = ""
                                                     End Using
                                                 Next
-                                                'Finish the transaction
-                                                myTr.Commit()
                                             End Using
                                         End If
                                     End Using

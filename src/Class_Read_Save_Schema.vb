@@ -604,10 +604,10 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                                     DataGridView_Departs.Item("CABLE", Int_Row).Value = acAttRef.TextString
                                                                 ElseIf acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_DEPART_PUISSANCE Then
                                                                     DataGridView_Departs.Item("PUISSANCE", Int_Row).Value = acAttRef.TextString
-                                                                ElseIf acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_DEPART_REFERENCE3 Then
-                                                                    ' REFERENCE3 is the only reference attribute read
-                                                                    ' here. Its text is appended after " # ", so a fresh
-                                                                    ' row holding value X shows " # X".
+                                                                ElseIf acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_DEPART_REFERENCE2 OrElse acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_DEPART_REFERENCE3 Then
+                                                                    ' REFERENCE2 and REFERENCE3 are read as parts 2 and 3,
+                                                                    ' each appended after " # ", so a fresh row holding X
+                                                                    ' and Y shows " # X # Y".
                                                                     If DataGridView_Departs.Item("Column_Reference", Int_Row).Value = "" Then
                                                                         DataGridView_Departs.Item("Column_Reference", Int_Row).Value = " # " & acAttRef.TextString
                                                                     Else

@@ -78,7 +78,7 @@ Partial Public Class Form_Schema_Elec
             End Using
         Else
             'Modification atrtibut  amont
-            If My_form_jdb_schema_elec.Bool_modification_Amont_Reperer_JDB = True And My_form_jdb_schema_elec.Bool_modification_JDB_AMONT_Reperer_Arrivée_Folio = True Or My_form_jdb_schema_elec.Bool_modification_Amont_Repere_Depart_Folio = True Then
+            If My_form_jdb_schema_elec.Bool_modification_Amont_Reperer_JDB = True Or My_form_jdb_schema_elec.Bool_modification_JDB_AMONT_Reperer_Arrivée_Folio = True Or My_form_jdb_schema_elec.Bool_modification_Amont_Repere_Depart_Folio = True Then
                 Using Class_Read_Save_Schema As New Class_Read_Save_Schema
                     Class_Read_Save_Schema.Bloc_JDB_Save_Attribut(db, My_form_jdb_schema_elec.TextBox_JDB_AMONT_Reperer_Arrivée_Folio.Text, My_form_jdb_schema_elec.TextBox_Amont_Reperer_JDB.Text, My_form_jdb_schema_elec.TextBox_JDB_Amont_Repere_Depart_Folio.Text, My_form_jdb_schema_elec.Lecture_STR_Handle_jdb_AMONT)
                 End Using
@@ -93,7 +93,7 @@ Partial Public Class Form_Schema_Elec
             End Using
         Else
             'Modification atrtibut  Aval
-            If My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Nom_JDB = True And My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Repere_Arrivée_Folio = True Or My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Repere_Depart_Folio = True Then
+            If My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Nom_JDB = True Or My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Repere_Arrivée_Folio = True Or My_form_jdb_schema_elec.Bool_modification_JDB_Aval_Repere_Depart_Folio = True Then
                 Using Class_Read_Save_Schema As New Class_Read_Save_Schema
                     Class_Read_Save_Schema.Bloc_JDB_Save_Attribut(db, My_form_jdb_schema_elec.TextBox_JDB_Aval_Repere_Arrivée_Folio.Text, My_form_jdb_schema_elec.TextBox_JDB_Aval_Nom_JDB.Text, My_form_jdb_schema_elec.TextBox_JDB_Aval_Repere_Depart_Folio.Text, My_form_jdb_schema_elec.Lecture_STR_Handle_jdb_AVAL)
                 End Using
@@ -432,10 +432,12 @@ Partial Public Class Form_Schema_Elec
             Next a
         End If
 
-        If I = 0 Then
-            MsgBox("Aucune Erreur trouvée", vbInformation, "DRANERO-AppliCAD")
-        Else
-            MsgBox("Erreur type de protection trouvée, indiqué en rouge dans le tableau", vbInformation, "DRANERO-AppliCAD")
+        If Bool_afficher_message = True AndAlso ToolStripMenuItem_Descrption_Type_Verif.Checked = True Then
+            If I = 0 Then
+                MsgBox("Aucune Erreur trouvée", vbInformation, "DRANERO-AppliCAD")
+            Else
+                MsgBox("Erreur type de protection trouvée, indiqué en rouge dans le tableau", vbInformation, "DRANERO-AppliCAD")
+            End If
         End If
     End Sub
 
@@ -526,7 +528,7 @@ Partial Public Class Form_Schema_Elec
                         Process.Start(SaveFileDialog_Excel.FileName)
                     End If
 
-                Catch myException As Teigha.Runtime.Exception
+                Catch myException As System.Exception
 
                     MsgBox(My.Resources.Erreur_lors_de_la_création_du_0 & vbNewLine & myException.Message, vbInformation, My.Resources.DRANERO_AppliCAD_Erreur)
                 End Try

@@ -78,7 +78,7 @@ Partial Public Class Form_Schema_Elec
                     If MsgBox(My.Resources.Souhaitez_vous_ouvrir_le_fichi0, vbYesNo, "DRANERO-BrasaNix") = vbYes Then
                         Process.Start(SaveFileDialog_Excel.FileName)
                     End If
-                Catch ex As Teigha.Runtime.Exception
+                Catch ex As System.Exception
                     MsgBox(My.Resources.Erreur_lors_de_la_création_du_ & vbNewLine & ex.Message, MsgBoxStyle.Information, My.Resources.DRANERO_BrasaNix_Erreur)
                 End Try
 
@@ -249,8 +249,8 @@ Partial Public Class Form_Schema_Elec
                 bool_open_dwg = True
             End If
 
-            Arret_Progress_bar()
         End If
+        Arret_Progress_bar()
 
     End Sub
     Private Sub Open()

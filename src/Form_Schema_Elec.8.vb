@@ -13,11 +13,17 @@ Partial Public Class Form_Schema_Elec
                 ' The template is copied over the chosen file, which must not be open elsewhere.
                 If class_outils.FileInUse(SaveFileDialog_Excel_XLSX.FileName) = False Then
                     Active_Progress_bar()
-                    Dim DRANERO As New Class_Logiciel_DRANERO_Applicad
-                    My.Computer.FileSystem.CopyFile(DRANERO.Path_Schema_Modele_Excel, SaveFileDialog_Excel_XLSX.FileName, True)
-                    Using Class_DRANERO_Excel As New Class_DRANERO_Excel
-                        Class_DRANERO_Excel.Schema_Carnet_cables_dans_excel(DataGridView_Départs, SaveFileDialog_Excel_XLSX.FileName, OpenFileDialog_DWG.SafeFileName)
-                    End Using
+                    Try
+                        Dim DRANERO As New Class_Logiciel_DRANERO_Applicad
+                        My.Computer.FileSystem.CopyFile(DRANERO.Path_Schema_Modele_Excel, SaveFileDialog_Excel_XLSX.FileName, True)
+                        Using Class_DRANERO_Excel As New Class_DRANERO_Excel
+                            Class_DRANERO_Excel.Schema_Carnet_cables_dans_excel(DataGridView_Départs, SaveFileDialog_Excel_XLSX.FileName, OpenFileDialog_DWG.SafeFileName)
+                        End Using
+                    Catch ex As System.Exception
+                        Arret_Progress_bar()
+                        MsgBox(My.Resources.Erreur_lors_de_la_création_du_0 & vbNewLine & ex.Message, vbInformation, My.Resources.DRANERO_AppliCAD_Erreur)
+                        Exit Sub
+                    End Try
                     Arret_Progress_bar()
                     MsgBox(My.Resources.Traitement_terminé, MsgBoxStyle.Information, "DRANERO-BrasaNix")
                 Else

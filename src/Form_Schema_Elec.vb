@@ -150,7 +150,7 @@ Partial Public Class Form_Schema_Elec
                     Msg_result_message = MsgBoxResult.Cancel
                 End If
 
-            Catch ex As Teigha.Runtime.Exception
+            Catch ex As System.Exception
                 MsgBox(My.Resources.Erreur_restauration_Merci_de_f, MsgBoxStyle.Information, "DRANERO-AppliCAD")
                 Msg_result_message = MsgBoxResult.Cancel
             End Try
@@ -254,7 +254,7 @@ Partial Public Class Form_Schema_Elec
         My_insertion_jdb.DataGridView_Protection("DIFFERENTIEL", 0).Value = Differentiel
         My_insertion_jdb.DataGridView_Protection("TYPE", 0).Value = Type
         My_insertion_jdb.DataGridView_Protection("ACCESSOIRE_PROTECTION", 0).Value = Repere
-        My_insertion_jdb.DataGridView_Protection("REPERE_ACCESSOIRE_PROTECTION", 0).Value = Element_apres_protection
+        My_insertion_jdb.DataGridView_Protection("REPERE_ACCESSOIRE_PROTECTION", 0).Value = Repere_element_apres_protection
         My_insertion_jdb.DataGridView_Protection("AMONT_RAC", 0).Value = AMONT_RAC
 
         Dim Class_save_read As New Class_Read_Save_Schema

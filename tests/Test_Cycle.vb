@@ -134,6 +134,20 @@ Public Class Test_Cycle
         Assert.AreEqual(10, Noms_departs().Length, "a folio row and its 9 départs")
         ' The company comes from the settings.
         Assert.AreEqual("Elec Test", Forme.TextBox_nom_societe.Text)
+
+        ' Without the model, New says so and the drawing open stays as it was.
+        Dim Str_Modele As String = New Class_Logiciel_DRANERO_Applicad().Path_Schema_Elec_Modele_Dwg()
+        File.Move(Str_Modele, Str_Modele & ".cache")
+        Try
+            Forme.Bool_modification_du_dwg = False
+            Repondre(Path.Combine(Str_Dossier, "Sans modele.dwg"), "OK")
+            Cliquer("NouveauToolStripButton_Click")
+        Finally
+            File.Move(Str_Modele & ".cache", Str_Modele)
+        End Try
+        Assert.IsFalse(File.Exists(Path.Combine(Str_Dossier, "Sans modele.dwg")))
+        Assert.AreEqual("DRANERO-BrasaNix - " & Str_Path, Forme.Text)
+        Assert.AreEqual("", Forme.ToolStripStatusLabel_En_cours.Text)
     End Sub
 
     <Test>

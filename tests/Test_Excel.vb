@@ -90,11 +90,11 @@ Public Class Test_Excel
         Assert.AreEqual({"1Q1", "1Q2", "2Q1"}, Protections.Select(Function(B) B.Elements("Attribute").First(Function(A) A.Attribute("tag").Value = "REPERE").Attribute("text").Value).ToArray())
 
         ' The busbar of each folio, as its dialog reads it from the drawing.
-        For Each Folio In {(0, "JDB1"), (10, "JDB2")}
+        For Each Folio In {(0, "JDB1|NO0"), (10, "JDB2|")}
             Dim Str_jdb = ""
             Repondre(New Action(Of Form)(
                 Sub(F)
-                    Str_jdb = DirectCast(F, Form_JDB_Schema_Elec).TextBox_Amont_Reperer_JDB.Text
+                    Str_jdb = DirectCast(F, Form_JDB_Schema_Elec).TextBox_Amont_Reperer_JDB.Text & "|" & DirectCast(F, Form_JDB_Schema_Elec).DataGridView_Protection.Item("REPERE_ACCESSOIRE_PROTECTION", 0).Value
                     DirectCast(F, Form_JDB_Schema_Elec).Button_Cancel.PerformClick()
                 End Sub))
             Appeler(Forme, "DataGridView_Départs_CellClick", G, New DataGridViewCellEventArgs(G.Columns("DESCRIPTION").Index, Folio.Item1))
@@ -120,6 +120,7 @@ Public Class Test_Excel
                                  (28, 8, "TGBT"), (28, 13, "12/03/2024"), (30, 13, "JD"), (38, 3, "TN-S"), (38, 8, "25"),
                                  (40, 3, "Armoire 1#IP55"), (38, 19, "Oui"), (39, 19, "Oui"),
                                  (47, 1, "Tri"), (47, 2, "Amont Arrivee"), (47, 11, "JDB1"),
+                                 (49, 1, "Aucune"), (49, 2, "Tri"), (49, 6, "Contact NO"), (49, 17, "Q0"), (49, 18, "NO0"),
                                  (54, 1, "Disjoncteur"), (54, 2, "Mono"), (54, 3, "10"), (54, 7, "L1"), (54, 9, "3G1.5"), (54, 16, "Bornes"),
                                  (55, 1, "Disjoncteur"), (55, 2, "Mono"), (55, 3, "16"), (55, 7, "PC1"),
                                  (68, 1, "Tri"), (68, 2, "Amont Arrivee"), (68, 11, "JDB2"),
@@ -171,6 +172,26 @@ Public Class Test_Excel
             Assert.AreEqual("CH1", F.Cell(10, 1).GetString())
             Assert.IsTrue(F.Cell(11, 1).IsEmpty())
         End Using
+
+        ' Without their workbook templates, these steps and the cable book export say so, and the
+        ' window is ready again.
+        Dim Modeles = {New Class_Logiciel_DRANERO_Applicad().Path_Schema_Modele_Excel(), New Class_Logiciel_DRANERO_Brasanix().Path_ATTRIBUTS_EXCEL()}
+        For Each Str_modele In Modeles
+            File.Move(Str_modele, Str_modele & ".cache")
+        Next
+        Forme.bool_open_dwg = True
+        Try
+            For Each Str_bouton In {"Button_Creation_carnet_cable_Click", "Button_Note_de_calcul_Click", "ToolStripMenuItem_carnet_exporter_excel_Click"}
+                Repondre(Path.Combine(Dossier, "Sans modele.xlsx"), "OK")
+                Cliquer(Str_bouton)
+                Assert.AreEqual(0, Reponses_restantes())
+                Assert.AreEqual("", Forme.ToolStripStatusLabel_En_cours.Text)
+            Next
+        Finally
+            For Each Str_modele In Modeles
+                File.Move(Str_modele & ".cache", Str_modele)
+            Next
+        End Try
     End Sub
 
     <Test>

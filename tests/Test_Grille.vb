@@ -1,3 +1,4 @@
+Imports System.Xml.Linq
 Imports ZenneLin
 
 ''' <summary>
@@ -65,6 +66,13 @@ Public Class Test_Grille
     <Test>
     Public Sub J9_Modifier_un_depart_change_le_dessin()
         Ouvrir_schema_deux_folios()
+        ' The départs' references, which the grid does not show, are kept through a save.
+        Dim Xml = XDocument.Load(Str_Schema)
+        For Each A In Xml.Descendants("Attribute").Where(Function(x) x.@tag = "REFERENCE2" OrElse x.@tag = "REFERENCE3")
+            A.@text = "R" & Right(A.@tag, 1)
+        Next
+        Xml.Save(Str_Schema)
+        Rouvrir()
         Dim G = Fenetre.DataGridView_Départs
         Dim r = Rangee(2, 1)
         Dim Saisie = {"NOM_DEPART=D201", "DESCRIPTION=Eclairage # Bureau # Etage 1", "TYPE_CABLE=U-1000 R2V", "CABLE=3G2,5", "COMMENTAIRE=Tri 16A",
@@ -78,6 +86,8 @@ Public Class Test_Grille
 
         ' The drawing read back gives every value typed.
         Assert.AreEqual(Saisie, Saisie.Select(Function(v) v.Split("="c)(0) & "=" & CStr(G(v.Split("="c)(0), r).Value)).ToArray())
+        Dim Depart = XDocument.Load(Str_Schema).Descendants("BlockReference").Single(Function(B) B.Elements("Attribute").Any(Function(A) A.@tag = "NOM_DEPART" AndAlso A.@text = "D201"))
+        Assert.AreEqual({"R2", "R3"}, {"REFERENCE2", "REFERENCE3"}.Select(Function(t) Depart.Elements("Attribute").Single(Function(A) A.@tag = t).@text).ToArray())
         ' The protection is drawn in its départ's column.
         Using Outils As New Class_Outils_Schema
             Dim db = Champ(Fenetre, "db")

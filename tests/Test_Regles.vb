@@ -13,6 +13,8 @@ Public Class Test_Regles
             Assert.AreEqual("RAC_BORNES_+_BAES_3", BD.Str_Nom_bloc_RACCORDEMENT("Bornes + BAES", "Tri"))
             Assert.AreEqual("ELEM_CONTACTEUR_2", BD.Str_Nom_bloc_APRES_PROT("Contacteur", "Mono"))
             Assert.AreEqual("JDB_AMONT_ARRIVEE_4", BD.Str_Nom_bloc_JDB("Amont Arrivee", "Tétra"))
+            ' A connection built for a Tri TNC-TNS protection is one that the drawing's reading knows.
+            Assert.IsTrue(BD.Bool_test_bloc_RACCORDEMENT(BD.Str_Nom_bloc_RACCORDEMENT("Bornes + BAES", "Tri TNC-TNS")))
             ' An empty choice or a type without a digit gives no block.
             Assert.AreEqual("", BD.Str_Nom_bloc_RACCORDEMENT("", "Tri"))
             Assert.AreEqual("", BD.Str_Nom_bloc_APRES_PROT("Contacteur", "Tri TNC-TNS"))
