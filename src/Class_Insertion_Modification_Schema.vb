@@ -39,12 +39,8 @@ Public Class Class_Insertion_Modification_Schema
                 Try
                     Enum_Block_tbl = bTable.GetEnumerator()
                     While Enum_Block_tbl.MoveNext()
-                        Dim btrId As ObjectId
-                        btrId = Enum_Block_tbl.Current
-                        Using btr As BlockTableRecord = transaction.GetObject(btrId, OpenMode.ForRead)
-                            Dim Str_nom As String
-                            Str_nom = btr.Name
-                            If Str_nom = Str_nom_bloc Then
+                        Using btr As BlockTableRecord = transaction.GetObject(Enum_Block_tbl.Current, OpenMode.ForRead)
+                            If btr.Name = Str_nom_bloc Then
                                 ' Leaving here still runs the Finally and the Using blocks. The
                                 ' read-only transaction ends without a commit, and nothing was
                                 ' changed.
@@ -54,15 +50,15 @@ Public Class Class_Insertion_Modification_Schema
                     End While
                 Finally
                     If Enum_Block_tbl IsNot Nothing Then
-                        DirectCast(Enum_Block_tbl, IDisposable).Dispose()
+                        Enum_Block_tbl.Dispose()
                     End If
                 End Try
             End Using
         End Using
         Try
-            Dim Class_TCH As New Class_Logiciel_DRANERO_Brasanix
+            Dim My_Logiciel_DRANERO_Brasanix As New Class_Logiciel_DRANERO_Brasanix
             Using db2 As New Database(False, False)
-                db2.ReadDwgFile(Class_TCH.Path_Schema_Elec_Modele_Dwg, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
+                db2.ReadDwgFile(My_Logiciel_DRANERO_Brasanix.Path_Schema_Elec_Modele_Dwg, FileOpenMode.OpenForReadAndAllShare, False, Nothing)
                 ' Copies the template's block of this name into DB under the same name. The last
                 ' argument asks that db2 be kept intact.
                 DB.Insert(Str_nom_bloc, Str_nom_bloc, db2, True)
@@ -93,11 +89,11 @@ Public Class Class_Insertion_Modification_Schema
                                     Str_Handle = ID_OBJ.Handle.ToString
 
                                     ' ajout de la serie de champ pour les attributes
-                                    Using Class_TCH_Teigha As New Class_DRANERO_Teigha
+                                    Using My_Class_Teigha As New Class_DRANERO_Teigha
                                         ' Runs after AppendEntity because it needs the new
                                         ' ObjectId, and it runs inside the same transaction before
                                         ' the commit.
-                                        Class_TCH_Teigha.Actualisation_attribut(ID_OBJ)
+                                        My_Class_Teigha.Actualisation_attribut(ID_OBJ)
                                     End Using
                                 End Using
                             End Using
@@ -118,13 +114,12 @@ Public Class Class_Insertion_Modification_Schema
     ''' </summary>
     Public Sub Suppression_folio(ByRef DB As Database, Str_Handle_folio As String)
         Dim Position_folio As Double
-        Using Class_Outils_Teigha As New Class_Outils_Schema
-            Position_folio = Class_Outils_Teigha.Position_X_Bloc_Handle(DB, Str_Handle_folio)
+        Using Class_Outils_Schema As New Class_Outils_Schema
+            Position_folio = Class_Outils_Schema.Position_X_Bloc_Handle(DB, Str_Handle_folio)
         End Using
-        Dim Int_Largeur_Folio As Double
+        Dim Dbl_Position_fin_folio As Double
         Using Class_BD_schema_elec As New Class_BD_Schema
-            ' Despite its name, this holds the right edge X, not a width.
-            Int_Largeur_Folio = Position_folio + Class_BD_schema_elec.Int_export_Largeur_folios
+            Dbl_Position_fin_folio = Position_folio + Class_BD_schema_elec.Int_export_Largeur_folios
         End Using
         ' Creation de la transaction
         Using transaction As Transaction = DB.TransactionManager.StartTransaction()
@@ -135,11 +130,6 @@ Public Class Class_Insertion_Modification_Schema
                         Try
                             ' open the geo DBobject
                             Using geoentity As DBObject = transaction.GetObject(IdEntity, OpenMode.ForWrite, False, True)
-                                Dim geo_classente As String = ""
-                                Try
-                                    geo_classente = geoentity.GetType.Name
-                                Catch
-                                End Try
                                 ' Recup Position
                                 Try
                                     Dim geoSet As Object = geoentity
@@ -149,7 +139,7 @@ Public Class Class_Insertion_Modification_Schema
                                     Dim Double_Position As Double = geoSet.Position(0)
                                     If Position_folio <= Double_Position Then
                                         ' Si c'est dans le dimensionnement
-                                        If Int_Largeur_Folio >= Double_Position Then
+                                        If Dbl_Position_fin_folio >= Double_Position Then
                                             geoentity.Erase()
                                         End If
                                     End If

@@ -63,7 +63,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Public Sub Read_Schema_pour_remplir_datagridview_JDB(ByVal db As Database, ByVal Str_HANDLE_Folio_a_modifier As String, ByRef My_Form_JDB_Schema_Elec As Form_JDB_Schema_Elec, Optional ByVal My_DataGridView_Liste_Element As DataGridView = Nothing)
         Using MyClass_Schema As New Class_BD_Schema
-            'récupere l'ensemble des blocs se trouvant dans la fenêtre liste schéma électrique, triés par ordre de Y croissant
+            'récupere l'ensemble des blocs se trouvant dans la fenêtre liste schéma électrique, triés par X puis par Y croissants
             If My_DataGridView_Liste_Element Is Nothing Then
                 ' A block list from an earlier call can be passed in to avoid scanning model space
                 ' again. It must have the columns built by Création_datagridview_liste_bloc and be
@@ -77,17 +77,15 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
             For i = 0 To My_DataGridView_Liste_Element.RowCount - 1
                 Dim Str_Nom_bloc As String = My_DataGridView_Liste_Element.Item("Column_Nom", i).Value
                 Dim Str_HANDEL_bloc As String = My_DataGridView_Liste_Element.Item("Column_HANDEL", i).Value
-                ' Column_Y holds the Double rounded to 4 decimals, and it is kept as a Double here
-                ' despite the Int prefix.
-                Dim Int_Y_Bloc As Double = My_DataGridView_Liste_Element.Item("Column_Y", i).Value
+                ' Column_Y holds the Double rounded to 4 decimals.
+                Dim Dbl_Y_Bloc As Double = My_DataGridView_Liste_Element.Item("Column_Y", i).Value
 
                 If Str_Nom_bloc = MyClass_Schema.Str_Bloc_Folios Then 'Bloc JDB
                     If Str_HANDEL_bloc = Str_HANDLE_Folio_a_modifier Then
-                        ' This row is needed even though its index is never used. The protection,
-                        ' connection and accessory inserts below write into the last row of
-                        ' DataGridView_Protection, and they return without doing anything when
-                        ' that grid has no row.
-                        Dim INdex_Row As Integer = My_Form_JDB_Schema_Elec.DataGridView_Protection.Rows.Add()
+                        ' The protection, connection and accessory inserts below write into the
+                        ' last row of DataGridView_Protection, and they return without doing
+                        ' anything when that grid has no row.
+                        My_Form_JDB_Schema_Elec.DataGridView_Protection.Rows.Add()
                         Bool_JDB_Actuellement_en_cours_de_modif = True 'le JDB en cours de modif est trouvé, on peut ainsi ajouter les blocs se trouvant en dessous
                     Else
                         ' A second folio block after the edited one ends the collection, because
@@ -98,16 +96,16 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                 End If
                 If Bool_JDB_Actuellement_en_cours_de_modif Then 'si le JDB a été trouvé, on sait que les prochains blocs non JDB sont sur le JDB on les insere dans la FORM_JDB
                     'si en dessous du JDB aval
-                    If Int_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Raccordement_Depart_sur_JDB Then
+                    If Dbl_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Raccordement_Depart_sur_JDB Then
                         If MyClass_Schema.Bool_test_bloc_JDB(Str_Nom_bloc) Then 'Si le bloc est un JDB
-                            If Int_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Protection_JDB Then 'on regarde si c'est au niveau du jdb mais apres protection ou directement sur le JDB
+                            If Dbl_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Protection_JDB Then 'on regarde si c'est au niveau du jdb mais apres protection ou directement sur le JDB
                                 Insere_dans_FORM_JDB_BLOC_JDB(db, My_Form_JDB_Schema_Elec, My_DataGridView_Liste_Element, i, Class_Read_Save_Schema.Type_JDB.Amont)
                             Else
                                 Insere_dans_FORM_JDB_BLOC_JDB(db, My_Form_JDB_Schema_Elec, My_DataGridView_Liste_Element, i, Class_Read_Save_Schema.Type_JDB.Aval)
                             End If
                         Else 'si c'est bien un element sur barre
                             If MyClass_Schema.Bool_test_bloc_Element_sur_JDB(Str_Nom_bloc) Then 'si c'est un element apres protection JDB
-                                If Int_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Protection_JDB Then 'on regarde si c'est au niveau du jdb mais apres protection ou directement sur le JDB
+                                If Dbl_Y_Bloc > MyClass_Schema.Int_export_hauteur_insertion_Protection_JDB Then 'on regarde si c'est au niveau du jdb mais apres protection ou directement sur le JDB
                                     Insere_dans_FORM_JDB_BLOC_ELEMENT_SUR_JDB(db, My_Form_JDB_Schema_Elec, My_DataGridView_Liste_Element, i, Class_Read_Save_Schema.Type_JDB.Amont)
                                 Else
                                     Insere_dans_FORM_JDB_BLOC_ELEMENT_SUR_JDB(db, My_Form_JDB_Schema_Elec, My_DataGridView_Liste_Element, i, Class_Read_Save_Schema.Type_JDB.Aval)
@@ -147,7 +145,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
             DataGridView_Departs.Columns(j).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
         Next
         Using MyClass_Schema As New Class_BD_Schema
-            'récupere l'ensemble des blocs se trouvant dans la fenêtre, triés par ordre de Y croissant
+            'récupere l'ensemble des blocs se trouvant dans la fenêtre, triés par X puis par Y croissants
             Dim My_DataGridView_Liste_Element As DataGridView = Création_datagridview_liste_bloc(db)
             ' Folio numbering restarts at 1 on every call.
             Dim Int_Numero_Folio As Integer = 1
@@ -1022,7 +1020,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' fail to open or read are left out. The caller receives the new grid.
     ''' </summary>
     Public Function Création_datagridview_liste_bloc(ByVal database As Database) As DataGridView
-        'créé un datagridview temporaire contenant l'ensemble des blocs se trouvant dans la fenêtre, trié par valeur Y croissant
+        'créé un datagridview temporaire contenant l'ensemble des blocs se trouvant dans la fenêtre, trié par X puis par Y croissants
         Création_datagridview_liste_bloc = New DataGridView
         ' With AllowUserToAddRows left on, the grid would keep an empty placeholder row that
         ' RowCount includes. The readers loop up to RowCount - 1 and would then meet a row whose
@@ -1324,13 +1322,8 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 For i = 0 To acBlkRefAttCol.Count - 1
                                                     Using acAttRef As AttributeReference = acBlkRefAttCol(i).GetObject(OpenMode.ForWrite, False, True)
                                                         Using MyClass_Schema As New Class_BD_Schema
-                                                            Dim Bool_Arreter_boucle As Boolean = False
-                                                            If Bool_Arreter_boucle = False Then
-                                                                If acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_RACCORDEMENT Then
-                                                                    acAttRef.TextString = DataGridView_Departs.Item("REPERE_RACCORDEMENT", Int_Row).Value
-                                                                End If
-                                                            Else
-
+                                                            If acAttRef.Tag = MyClass_Schema.Str_Attributs_BLOC_RACCORDEMENT Then
+                                                                acAttRef.TextString = DataGridView_Departs.Item("REPERE_RACCORDEMENT", Int_Row).Value
                                                             End If
                                                         End Using
                                                     End Using
@@ -1670,10 +1663,8 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
         Using MyClass_Schema As New Class_BD_Schema
             Dim Str_Type_protection = DataGridView_Departs.Item("TYPE_PROTECTION", Int_Row).Value
             Dim Str_Nom_protection As String = DataGridView_Departs.Item("PROTECTION", Int_Row).Value
-            ' Str_Intensite holds the DIFFERENTIEL cell, not the INTENSITE cell, and is passed as
-            ' the first argument of the name lookup.
-            Dim Str_Intensite = DataGridView_Departs.Item("DIFFERENTIEL", Int_Row).Value
-            Dim Str_bloc_a_inserer = MyClass_Schema.Str_Nom_bloc_Protection(Str_Intensite, Str_Type_protection, Str_Nom_protection)
+            Dim Str_Differentiel = DataGridView_Departs.Item("DIFFERENTIEL", Int_Row).Value
+            Dim Str_bloc_a_inserer = MyClass_Schema.Str_Nom_bloc_Protection(Str_Differentiel, Str_Type_protection, Str_Nom_protection)
             If Str_bloc_a_inserer <> "" Then
                 Dim Str_handle_bloc_insere As String = ""
                 Using MyClass_Insertion_Modification As New Class_Insertion_Modification_Schema
