@@ -28,7 +28,7 @@ Public Class Class_BD_Schema
     ''' <summary>
     ''' Declared Double, unlike its neighbours, so that it can hold the fractional height.
     ''' </summary>
-    Private int_hauteur_insertion_Element_JDB_AMONT As Double = 2027.7999 '2030 au départ
+    Private double_hauteur_insertion_Element_JDB_AMONT As Double = 2027.7999 '2030 au départ
     Private int_hauteur_insertion_Protection_JDB As Integer = 1750 '2000 au départ
     Private int_hauteur_insertion_raccordement_depart_sur_jdb As Integer = 1600
     Private int_hauteur_insertion_AMONT_RACCORDEMENT_JDB As Integer = 1885
@@ -240,7 +240,6 @@ Public Class Class_BD_Schema
     '''''''''''''''''''''    POINT 3D DE L'INSERTION '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Public Function Point_3D_Insertion_RACCORDEMENT(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
@@ -248,69 +247,55 @@ Public Class Class_BD_Schema
         ' Centres the block in its départ column with X + 297 / 2 = X + 148.5, since / is floating
         ' division. For example, X = 891 gives 1039.5. The other single-column points use the same
         ' offset and differ only in height.
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_RACCORDEMENT, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_RACCORDEMENT, 0)
     End Function
     Public Function Point_3D_Insertion_APRES_PROTECTION(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_APRES_PROTECTION, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_APRES_PROTECTION, 0)
     End Function
     Public Function Point_3D_Insertion_Element_JDB_apres_protection_JDB_Amont(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
         ' This height is a Double, so the element sits at 2027.7999 rather than a whole unit.
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_Element_JDB_AMONT, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, double_hauteur_insertion_Element_JDB_AMONT, 0)
     End Function
     Public Function Point_3D_Insertion_Element_JDB_apres_protection_JDB_Aval(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
         ' Gives the same point as Point_3D_Insertion_JDB_AVAL, since both use the downstream
         ' busbar height of 1700.
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AVAL, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AVAL, 0)
     End Function
     Public Function Point_3D_Insertion_JDB_Amont(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AMONT, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AMONT, 0)
     End Function
     Public Function Point_3D_Insertion_JDB_AVAL(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AVAL, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_JDB_AVAL, 0)
     End Function
     'raccordement'
     Public Function Point_3D_Insertion_Raccordement_AMONT_DEPART(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_AMONT_RACCORDEMENT, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_AMONT_RACCORDEMENT, 0)
     End Function
     Public Function Point_3D_Insertion_Raccordement_AMONT_JDB(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
@@ -318,34 +303,27 @@ Public Class Class_BD_Schema
 
         ' Placed one column to the right of the given départ: X + 297 + 297 / 2 = X + 445.5. For
         ' example, X = 1000 gives 1445.5, at height 1885.
-        Point_3D = New Point3d(X + int_largeur_repere_départ + int_largeur_repere_départ / 2, int_hauteur_insertion_AMONT_RACCORDEMENT_JDB, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ + int_largeur_repere_départ / 2, int_hauteur_insertion_AMONT_RACCORDEMENT_JDB, 0)
     End Function
     'PROTECTION'
     Public Function Point_3D_Insertion_Protection_Depart(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
-        Point_3D = New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_protection, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ / 2, int_hauteur_insertion_protection, 0)
     End Function
-    Public Function Point_3D_Insertion_Protection_JDB(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_folio As String) As Point3d
-        Dim Point_3D As Point3d
+    Public Function Point_3D_Insertion_Protection_JDB(ByVal db As Teigha.DatabaseServices.Database, ByVal Str_handle_bloc_depart As String) As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
-            X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_folio)
+            X = classe_outils.Position_X_Bloc_Handle(db, Str_handle_bloc_depart)
         End Using
         ' Uses the same one-column shift as the upstream busbar connection (X + 445.5) at height
-        ' 1750. X is read from the block whose handle is passed in, which here is named a folio
-        ' handle.
-        Point_3D = New Point3d(X + int_largeur_repere_départ + int_largeur_repere_départ / 2, int_hauteur_insertion_Protection_JDB, 0)
-        Return Point_3D
+        ' 1750. X is read from the départ block whose handle is passed in.
+        Return New Point3d(X + int_largeur_repere_départ + int_largeur_repere_départ / 2, int_hauteur_insertion_Protection_JDB, 0)
     End Function
     'folio'
     Public Function Point_3D_Insertion_Nouveau_Folio(ByVal db As Teigha.DatabaseServices.Database) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_last_presentation(db)
@@ -354,17 +332,14 @@ Public Class Class_BD_Schema
         ' folio is placed at X + 2970 + 400 = X + 3370; for example, 0 gives 3370, leaving a
         ' 400-unit gap between sheets.
         If X = -1 Then
-            Point_3D = New Point3d(0, 0, 0)
-            Return Point_3D
+            Return New Point3d(0, 0, 0)
         Else
-            Point_3D = New Point3d(X + int_Largeur_folios + int_decallage_folios, 0, 0)
-            Return Point_3D
+            Return New Point3d(X + int_Largeur_folios + int_decallage_folios, 0, 0)
         End If
 
     End Function
     'départ'
     Public Function Point_3D_Insertion_Départ(ByVal db As Teigha.DatabaseServices.Database, ByVal Int_numero_depart As Integer) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_last_presentation(db)
@@ -372,18 +347,15 @@ Public Class Class_BD_Schema
         ' Départ n sits at X + 297 × n, at height 265; for example, n = 3 gives X + 891. Column 0
         ' at X holds the legend. With 9 départs per folio, the ninth starts at X + 2673 and ends
         ' at X + 2970, the folio width.
-        Point_3D = New Point3d(X + int_largeur_repere_départ * Int_numero_depart, int_hauteur_insertion_départ, 0)
-        Return Point_3D
+        Return New Point3d(X + int_largeur_repere_départ * Int_numero_depart, int_hauteur_insertion_départ, 0)
     End Function
     Public Function Point_3D_Insertion_Départ_Legende(ByVal db As Teigha.DatabaseServices.Database) As Point3d
-        Dim Point_3D As Point3d
         Dim X As Double
         Using classe_outils As New Class_Outils_Schema
             X = classe_outils.Position_X_Bloc_last_presentation(db)
         End Using
         ' The legend occupies column 0 at the folio's own X, just before départ 1.
-        Point_3D = New Point3d(X, int_hauteur_insertion_départ, 0)
-        Return Point_3D
+        Return New Point3d(X, int_hauteur_insertion_départ, 0)
     End Function
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     '''''''''''''''''''''    LES PROPRIETES '''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -565,11 +537,11 @@ Public Class Class_BD_Schema
         Return Bool_JDB
     End Function
     Public Function Bool_test_bloc_Element_sur_JDB(ByVal Str_Nom_bloc As String) As Boolean
-        Dim Bool_JDB As Boolean = False
+        Dim Bool_retour As Boolean = False
         ' Case-sensitive substring test. Names built by Str_Mise_en_forme_Symbole_ELEMENT_SUR_JDB
         ' are upper-case and match.
-        If InStr(Str_Nom_bloc, "ELEMGEN_") <> 0 Then Bool_JDB = True
-        Return Bool_JDB
+        If InStr(Str_Nom_bloc, "ELEMGEN_") <> 0 Then Bool_retour = True
+        Return Bool_retour
     End Function
     Public Function Bool_test_bloc_RACCORDEMENT_AMONT(ByVal Str_Nom_bloc As String) As Boolean
         Dim table_comparaison As New Data.DataTable
@@ -754,8 +726,6 @@ Fin_de_fonction:
     End Function
     Public Function Str_Retourne_protection(ByVal Str_Nom_bloc As String) As String
         Dim Str_retour As String = ""
-        Dim Str_chaine As String
-        Str_chaine = Microsoft.VisualBasic.Left(Str_Nom_bloc, 8)
         ' The first match wins in this order, so DISJ anywhere in the name takes precedence. "SEC"
         ' also matches "SECT". The checks are case-sensitive.
         If InStr(Str_Nom_bloc, "DISJ") <> 0 Then Str_retour = "Disjoncteur" : GoTo Fin_de_fonction
@@ -820,16 +790,16 @@ Fin_de_fonction:
     End Function
     Public Function Str_Retourne_ACCESSOIRE_PROTECTION(ByVal Str_Nom_bloc As String, ByRef DataGridView_Departs As Windows.Forms.DataGridView) As String
         Dim Str_retour As String = ""
-        Dim Combo_Apres_prot As Windows.Forms.DataGridViewComboBoxColumn = DataGridView_Departs.Columns("ACCESSOIRE_PROTECTION")
+        Dim Combo_Accessoire_prot As Windows.Forms.DataGridViewComboBoxColumn = DataGridView_Departs.Columns("ACCESSOIRE_PROTECTION")
         Dim I As Integer
-        For I = 0 To Combo_Apres_prot.Items.Count - 1
-            If Not Combo_Apres_prot.Items.Item(I) = "" Then
+        For I = 0 To Combo_Accessoire_prot.Items.Count - 1
+            If Not Combo_Accessoire_prot.Items.Item(I) = "" Then
                 Dim Str_comparaison As String
-                Str_comparaison = Str_Mise_en_forme_element_ACCESSOIRE_protection(Combo_Apres_prot.Items.Item(I))
+                Str_comparaison = Str_Mise_en_forme_element_ACCESSOIRE_protection(Combo_Accessoire_prot.Items.Item(I))
                 ' Same first-match substring rule as for after-protection elements; "ADD_" alone
                 ' is excluded by the empty check.
                 If InStr(Str_Nom_bloc.ToUpper, Str_comparaison) <> 0 Then
-                    Str_retour = Combo_Apres_prot.Items.Item(I)
+                    Str_retour = Combo_Accessoire_prot.Items.Item(I)
                     Exit For
                 End If
             End If
@@ -928,12 +898,12 @@ Fin_de_fonction:
         Str_Nom_bloc_APRES_PROT = Str_Nom_bloc_troncon
 Fin_de_fonction:
     End Function
-    Public Function Str_Nom_bloc_ACCESSOIRE_PROTECTION(ByVal Str_Datagridivew_valeur_Apres_prot As String, ByVal type_protection As String) As String
-        If Str_Datagridivew_valeur_Apres_prot = "" Then
+    Public Function Str_Nom_bloc_ACCESSOIRE_PROTECTION(ByVal Str_Datagridivew_valeur_Accessoire_prot As String, ByVal type_protection As String) As String
+        If Str_Datagridivew_valeur_Accessoire_prot = "" Then
             Str_Nom_bloc_ACCESSOIRE_PROTECTION = ""
             GoTo Fin_de_fonction
         End If
-        Dim Str_Nom_Apres_prot As String = Str_Mise_en_forme_element_ACCESSOIRE_protection(Str_Datagridivew_valeur_Apres_prot)
+        Dim Str_Nom_Accessoire_prot As String = Str_Mise_en_forme_element_ACCESSOIRE_protection(Str_Datagridivew_valeur_Accessoire_prot)
         Dim Str_chiffre As String = ""
         If type_protection = "Mono" Then Str_chiffre = "2"
         If type_protection = "Tétra" Then Str_chiffre = "4"
@@ -948,7 +918,7 @@ Fin_de_fonction:
             GoTo Fin_de_fonction
         End If
         Dim Str_Nom_bloc_troncon As String = ""
-        If Not Str_chiffre = "" Then Str_Nom_bloc_troncon = Str_Nom_Apres_prot & "_" & Str_chiffre
+        If Not Str_chiffre = "" Then Str_Nom_bloc_troncon = Str_Nom_Accessoire_prot & "_" & Str_chiffre
         Str_Nom_bloc_ACCESSOIRE_PROTECTION = Str_Nom_bloc_troncon
 Fin_de_fonction:
     End Function

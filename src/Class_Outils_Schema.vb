@@ -79,7 +79,6 @@ Public Class Class_Outils_Schema
                         Str_Nom_bloc = formCarnetCable.ImageList_exporter.Images.Keys.Item(formCarnetCable.int_image).ToString
                     End If
 
-                    Dim index As Integer = 0
                     For i = 0 To MyDatagridview.RowCount - 1
                         If MyDatagridview.Item("NOM_DEPART", i).Style.BackColor <> Color.Gray Then
                             ' A row is placed only if it is not Gray and at least one of its seven
@@ -96,7 +95,6 @@ Public Class Class_Outils_Schema
                                     ' 100-unit gaps. For example, row 3 goes to X = 300.
                                     myTr.Insertion_Bloc_Model_Space(db2, Str_Nom_bloc, i * 100, 0, Str_Colonnes.ToArray, Str_Valeurs.ToArray)
                                 End Using
-                                index = index + 1
                             End If
                         End If
                     Next
@@ -150,13 +148,13 @@ Public Class Class_Outils_Schema
         Dim My_class_Function_DRANERO As New Class_Fichier_Ini
         My_class_Function_DRANERO.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("SHEMA-ELEC-CARTOUCHE", My_Form_Parametre.DataGridView_Cartouche)
         Ajouter_datagridview_varible_bloc_DRANERO_Societe(My_Form_Parametre.DataGridView_Cartouche)
-        Dim Int_imageSize_logo_societe = Recherche_Image_Raster(db, My_Form_Parametre.DataGridView_Cartouche)
+        Dim Double_imageSize_logo_societe = Recherche_Image_Raster(db, My_Form_Parametre.DataGridView_Cartouche)
         ' Both dimensions must be non-zero before resizing. Logo.jpg is written in the DWG's own
         ' folder.
-        If Int_imageSize_logo_societe(0) <> 0 And Int_imageSize_logo_societe(1) <> 0 Then
+        If Double_imageSize_logo_societe(0) <> 0 And Double_imageSize_logo_societe(1) <> 0 Then
             Try
                 Using My_class_Outils As New Class_Outils
-                    My_class_Outils.resizeImage(str_path_image, Path.GetDirectoryName(Str_adresse_DWG) & "\Logo.jpg", Int_imageSize_logo_societe(0), Int_imageSize_logo_societe(1))
+                    My_class_Outils.resizeImage(str_path_image, Path.GetDirectoryName(Str_adresse_DWG) & "\Logo.jpg", Double_imageSize_logo_societe(0), Double_imageSize_logo_societe(1))
                 End Using
             Catch ex As Runtime.Exception
                 MsgBox(My.Resources.Erreur & ex.Message, vbInformation, "DRANERO-BrasaNix")
@@ -178,11 +176,11 @@ Public Class Class_Outils_Schema
         Dim My_class_Function_DRANERO As New Class_Fichier_Ini
         My_class_Function_DRANERO.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("SHEMA-ELEC-CARTOUCHE", My_Form_Parametre.DataGridView_Cartouche)
         Ajouter_datagridview_varible_bloc_DRANERO_Societe(My_Form_Parametre.DataGridView_Cartouche)
-        Dim Int_imageSize_logo_societe = Recherche_Image_Raster(db, My_Form_Parametre.DataGridView_Cartouche)
-        If Int_imageSize_logo_societe(0) <> 0 And Int_imageSize_logo_societe(1) <> 0 Then
+        Dim Double_imageSize_logo_societe = Recherche_Image_Raster(db, My_Form_Parametre.DataGridView_Cartouche)
+        If Double_imageSize_logo_societe(0) <> 0 And Double_imageSize_logo_societe(1) <> 0 Then
             Try
                 Dim My_class_Outils As New Class_Outils
-                My_class_Outils.resizeImage(Str_image_Logo_societe, Path.GetDirectoryName(Str_adresse_DWG) & "\Logo.jpg", Int_imageSize_logo_societe(0), Int_imageSize_logo_societe(1))
+                My_class_Outils.resizeImage(Str_image_Logo_societe, Path.GetDirectoryName(Str_adresse_DWG) & "\Logo.jpg", Double_imageSize_logo_societe(0), Double_imageSize_logo_societe(1))
             Catch ex As Runtime.Exception
                 MsgBox("Erreur : " & ex.Message, vbInformation, "DRANERO-BrasaNix")
                 Exit Sub
@@ -201,7 +199,7 @@ Public Class Class_Outils_Schema
     End Function
     Private Function Recherche_Image_Raster(db As Database, ByRef MyDatagridview As DataGridView)
         Dim ok As Boolean
-        Dim Int_imageSize(1) As Double
+        Dim Double_imageSize(1) As Double
         Using myTr As Transaction = db.TransactionManager.StartTransaction
             Using bt As BlockTable = myTr.GetObject(db.BlockTableId, OpenMode.ForRead)
                 For Each btrId As ObjectId In bt
@@ -219,21 +217,21 @@ Public Class Class_Outils_Schema
                                         ' Opens with openErased False and forceOpenOnLockedLayer
                                         ' True, so objects on locked layers are still opened.
                                         Using obj As DBObject = myTr.GetObject(ObjId, OpenMode.ForRead, False, True)
-                                            Dim Str As String = ""
+                                            Dim Str_Type_objet As String = ""
                                             '====Modif 31-10-2013 ===
                                             Try
-                                                Str = obj.GetType().Name
+                                                Str_Type_objet = obj.GetType().Name
                                             Catch ex As Exception
 
                                             End Try
                                             '====Fin Modif 31-10-2013 ===
-                                            If Str = "RasterImage" Then
+                                            If Str_Type_objet = "RasterImage" Then
                                                 Using myRaster As RasterImage = obj
-                                                    Int_imageSize(0) = myRaster.ImageWidth
-                                                    Int_imageSize(1) = myRaster.ImageHeight
+                                                    Double_imageSize(0) = myRaster.ImageWidth
+                                                    Double_imageSize(1) = myRaster.ImageHeight
                                                     ' Returns {ImageWidth, ImageHeight} of the first
                                                     ' raster image found. {0, 0} means none was found.
-                                                    Return Int_imageSize
+                                                    Return Double_imageSize
                                                 End Using
                                             End If
                                         End Using
@@ -251,11 +249,11 @@ Public Class Class_Outils_Schema
         End Using
 
         '==========Reinistialisation tableau=======
-        Int_imageSize(0) = 0.0
-        Int_imageSize(1) = 0.0
-        Return Int_imageSize
+        Double_imageSize(0) = 0.0
+        Double_imageSize(1) = 0.0
+        Return Double_imageSize
     End Function
-    Public Sub Save_description_bloc_attributs_carnet_cable(ByRef db As Database, ByRef DataGridView_Liste_Element As DataGridView, ByRef DataGridView_Liste_Variable As DataGridView, Str_Elements_a_recuperer As Type_element_a_reperer)
+    Public Sub Save_description_bloc_attributs_carnet_cable(ByRef db As Database, ByRef DataGridView_Liste_Element As DataGridView, ByRef DataGridView_Liste_Variable As DataGridView, Type_element As Type_element_a_reperer)
         Using myTr As Transaction = db.TransactionManager.StartTransaction
             Dim myBT As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
             Try
@@ -268,13 +266,13 @@ Public Class Class_Outils_Schema
                             Try
                                 Using obj As DBObject = myTr.GetObject(ObjId, OpenMode.ForRead, False, True)
                                     '====Modif 31-10-2013 ===
-                                    Dim Str As String = ""
+                                    Dim Str_Type_objet As String = ""
                                     Try
-                                        Str = obj.GetType().Name
+                                        Str_Type_objet = obj.GetType().Name
                                     Catch ex As Exception
 
                                     End Try
-                                    If Str = "BlockReference" Then
+                                    If Str_Type_objet = "BlockReference" Then
                                         ' Element rows are matched to block references by handle
                                         ' text. The first row with the same handle is written, and
                                         ' references with no row are left unchanged.
@@ -282,7 +280,7 @@ Public Class Class_Outils_Schema
                                         For i = 0 To DataGridView_Liste_Element.RowCount - 1
                                             Dim Str_Handle_bloc_DataGrid As String = DataGridView_Liste_Element.Item("Column_HANDEL", i).Value
                                             If Str_Handle_bloc_DataGrid = Str_Handle_bloc Then
-                                                Save_Attribut_SCHEMA_depuis_datagridview(myTr, ObjId, DataGridView_Liste_Element, DataGridView_Liste_Variable, i, Str_Elements_a_recuperer)
+                                                Save_Attribut_SCHEMA_depuis_datagridview(myTr, ObjId, DataGridView_Liste_Element, DataGridView_Liste_Variable, i, Type_element)
                                                 Exit For
                                             End If
                                         Next
@@ -308,20 +306,20 @@ Public Class Class_Outils_Schema
         End Using
     End Sub
     Private Sub Save_Attribut_SCHEMA_depuis_datagridview(ByRef ta As Transaction, ByRef id As ObjectId, ByRef DataGridView_Liste_Element As DataGridView,
-                                                        ByRef DataGridView_Liste_variable As DataGridView, Int_row As Integer, Str_Elements_a_recuperer As Type_element_a_reperer)
+                                                        ByRef DataGridView_Liste_variable As DataGridView, Int_row As Integer, Type_element As Type_element_a_reperer)
         '=== Récupération du nom du bloc dont le handle est recherché
-        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Str_Elements_a_recuperer)
+        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Type_element)
         Using obj_Blockreference As BlockReference = id.GetObject(OpenMode.ForWrite, False, True)
             '***Si c'est un bloc dynamique
-            Dim Str As String = ""
+            Dim Str_name As String = ""
             If obj_Blockreference.IsDynamicBlock Then
                 '****Recupère vrai nom du bloc depuis une blockreference
                 Using class_Teigha As New Class_DRANERO_Teigha
-                    Str = class_Teigha.Str_True_Name_Bloc_Dynamique(ta, obj_Blockreference)
+                    Str_name = class_Teigha.Str_True_Name_Bloc_Dynamique(ta, obj_Blockreference)
                 End Using
             Else
                 '****Sinon récupère top nom
-                Str = obj_Blockreference.Name
+                Str_name = obj_Blockreference.Name
             End If
             Dim Class_Fichier_Ini As New Class_Fichier_Ini
 
@@ -334,7 +332,7 @@ Public Class Class_Outils_Schema
                         Dim Str_Attribut_Import As String = DataGridView_Liste_variable.Item("Column_Attribut", row).Value
                         Dim Str_Type_element As String = DataGridView_Liste_variable.Item("Column_Liste", row).Value
                         '=== Verif bloc ====
-                        Dim Int_equivalence As Integer = InStr(Str, Str_Name_bloc_impot)
+                        Dim Int_equivalence As Integer = InStr(Str_name, Str_Name_bloc_impot)
 
                         ' Block names are matched by containment, so a row named AP_DISJ_0 also
                         ' matches AP_DISJ_0_DIFF. A row with an empty Column_Name matches every
@@ -358,33 +356,33 @@ Public Class Class_Outils_Schema
     ''' Returns "" for any member not listed, including Prot_Sous_JDB, Sommaire_0, Sommaire_50 and
     ''' Carnet_cables.
     ''' </summary>
-    Private Function Equivalent_DRANERO_Element_a_reperer(ByVal Str_Elements_a_recuperer As Type_element_a_reperer) As String
+    Private Function Equivalent_DRANERO_Element_a_reperer(ByVal Type_element As Type_element_a_reperer) As String
         Dim Str_equivalent As String = ""
-        If Str_Elements_a_recuperer = Type_element_a_reperer.Protections Then
+        If Type_element = Type_element_a_reperer.Protections Then
             Str_equivalent = "Repère - Protections"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Bornes Then
+        ElseIf Type_element = Type_element_a_reperer.Bornes Then
             Str_equivalent = "Repère - Bornes"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Bobine_MX Then
+        ElseIf Type_element = Type_element_a_reperer.Bobine_MX Then
             Str_equivalent = "Repère - Bobine MX"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Contacteur Then
+        ElseIf Type_element = Type_element_a_reperer.Contacteur Then
             Str_equivalent = "Repère - Contacteurs"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Telerupteur Then
+        ElseIf Type_element = Type_element_a_reperer.Telerupteur Then
             Str_equivalent = "Repère - Telerupteurs"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Folios Then
+        ElseIf Type_element = Type_element_a_reperer.Folios Then
             Str_equivalent = "Repère - Folios"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.PDG Then
+        ElseIf Type_element = Type_element_a_reperer.PDG Then
             Str_equivalent = "Repère - Page de garde"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Nbre_folios Then
+        ElseIf Type_element = Type_element_a_reperer.Nbre_folios Then
             Str_equivalent = "Repère - Nombre Folio"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Indice_Folio Then
+        ElseIf Type_element = Type_element_a_reperer.Indice_Folio Then
             Str_equivalent = "Repère - Indice Folio"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Bornes_Type_2 Then
+        ElseIf Type_element = Type_element_a_reperer.Bornes_Type_2 Then
             Str_equivalent = "Repère - Bornes Type 2"
         End If
         Return Str_equivalent
     End Function
-    Private Sub Teigha_Creation_datagriview_liste_bloc(ByVal database As Database, ByRef DataGridView_Liste_variable As DataGridView, ByRef DataGridView_Liste_Element As DataGridView, Str_Elements_a_recuperer As Type_element_a_reperer)
-        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Str_Elements_a_recuperer)
+    Private Sub Teigha_Creation_datagriview_liste_bloc(ByVal database As Database, ByRef DataGridView_Liste_variable As DataGridView, ByRef DataGridView_Liste_Element As DataGridView, Type_element As Type_element_a_reperer)
+        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Type_element)
 
         Using ta As Transaction = database.TransactionManager.StartTransaction
             Using myBt = DirectCast(database.BlockTableId.GetObject(OpenMode.ForRead), BlockTable)
@@ -393,15 +391,15 @@ Public Class Class_Outils_Schema
                     For Each ObjId As ObjectId In myBtr
                         Try
                             Using ent As DBObject = ta.GetObject(ObjId, OpenMode.ForRead, False, True)
-                                Dim Str As String = ""
+                                Dim Str_Type_objet As String = ""
                                 '====Modif 31-10-2013 ===
                                 Try
-                                    Str = ent.GetType().Name
+                                    Str_Type_objet = ent.GetType().Name
                                 Catch ex As Exception
 
                                 End Try
                                 ' Récupération de l'entite
-                                If Str = "BlockReference" Then
+                                If Str_Type_objet = "BlockReference" Then
                                     Using Blockreference As BlockReference = ent
                                         '***Definition du vrai nom
                                         Dim Str_name As String = ""
@@ -468,15 +466,15 @@ Public Class Class_Outils_Schema
                     For Each ObjId As ObjectId In myBtr
                         Try
                             Using ent As DBObject = ta.GetObject(ObjId, OpenMode.ForWrite, False, True)
-                                Dim Str As String = ""
+                                Dim Str_Type_objet As String = ""
                                 '====Modif 31-10-2013 ===
                                 Try
-                                    Str = ent.GetType().Name
+                                    Str_Type_objet = ent.GetType().Name
                                 Catch ex As Exception
 
                                 End Try
                                 ' Récupération de l'entite
-                                If Str = "BlockReference" Then
+                                If Str_Type_objet = "BlockReference" Then
                                     Using Blockreference As BlockReference = ent
                                         '***Definition du vrai nom
                                         Dim Str_name As String = ""
@@ -528,15 +526,15 @@ Public Class Class_Outils_Schema
                     For Each ObjId As ObjectId In myBtr
                         Try
                             Using ent As DBObject = ta.GetObject(ObjId, OpenMode.ForRead, False, True)
-                                Dim Str As String = ""
+                                Dim Str_Type_objet As String = ""
                                 '====Modif 31-10-2013 ===
                                 Try
-                                    Str = ent.GetType().Name
+                                    Str_Type_objet = ent.GetType().Name
                                 Catch ex As Exception
 
                                 End Try
                                 ' Récupération de l'entite
-                                If Str = "BlockReference" Then
+                                If Str_Type_objet = "BlockReference" Then
                                     Using Blockreference As BlockReference = ent
                                         '***Definition du vrai nom
                                         Dim Str_name As String = ""
@@ -598,10 +596,6 @@ Public Class Class_Outils_Schema
                         ' frames share a block name, as sheet frames do, the frame read last
                         ' decides the row's value.
                         If obj_Attributeref.Tag = Str_Attribut_Import And Int_equivalence > 0 Then
-                            Dim Str_text_datagridview As String = obj_Attributeref.TextString
-                            If Str_text_datagridview = Nothing Then
-                                Str_text_datagridview = ""
-                            End If
                             DataGridView_Liste_variable.Item("Column_Description", row).Value = obj_Attributeref.TextString
                             Exit For
                         End If
@@ -626,10 +620,6 @@ Public Class Class_Outils_Schema
                         ' Since the first matching row wins, an ini row with the same block and
                         ' tag overrides the built-in one.
                         If obj_Attributeref.Tag = Str_Attribut_import And Int_equivalence > 0 Then
-                            Dim Str_text_datagridview As String = obj_Attributeref.TextString
-                            If Str_text_datagridview = Nothing Then
-                                Str_text_datagridview = ""
-                            End If
                             obj_Attributeref.TextString = DataGridView_Liste_variable.Item("Column_Description", row).Value
                             Exit For
                         End If
@@ -683,7 +673,7 @@ Public Class Class_Outils_Schema
         My_Class_Outils.Delete_row_vide(My_Form_Parametre.DataGridView_Cartouche, "Column_Description")
         Importation_Valeur_AFFAIRE_dans_datagridview_cartouche(My_Form_Parametre.DataGridView_Cartouche, Str_numero_affaire, Str_nom_client, Str_service_client, Str_titre_affaire, Str_ss_titre_affaire, Str_titre_plan, Str_ss_titre_plan, Str_numero_plan, Str_IK1, Str_IK2, Str_regime, Str_description)
     End Sub
-    Public Sub Str_informations_nom_folio(db As Database, Str_Handle_folio As String, ByRef Str_nom_du_folio As String, ByRef Str_numero_du_folio As String)
+    Public Sub Importations_informations_nom_folio(db As Database, Str_Handle_folio As String, ByRef Str_nom_du_folio As String, ByRef Str_numero_du_folio As String)
         Dim MyDataGridview As New DataGridView
         MyDataGridview.AllowUserToAddRows = False
         MyDataGridview.Columns.Add("Column_Name", "Column_Name")
@@ -1040,13 +1030,13 @@ Public Class Class_Outils_Schema
                         Try
                             Using obj As DBObject = myTr.GetObject(ObjId, OpenMode.ForWrite, False, True)
                                 '====Modif 31-10-2013 ===
-                                Dim Str As String = ""
+                                Dim Str_Type_objet As String = ""
                                 Try
-                                    Str = obj.GetType().Name
+                                    Str_Type_objet = obj.GetType().Name
                                 Catch ex As Exception
 
                                 End Try
-                                If Str = "BlockReference" Then
+                                If Str_Type_objet = "BlockReference" Then
                                     Using Ref As BlockReference = obj
                                         Dim Str_namebloc As String = ""
                                         '***Recup vrai nom depuis bloc dynamique
@@ -1073,11 +1063,11 @@ Public Class Class_Outils_Schema
                                                         '=======Numero folio=========<<
                                                         Dim Str_numero_folio_valeur As String = Treeview_folios.Nodes(i).Nodes(t).Text
                                                         '==============try=========
-                                                        Str_numero_folio_valeur = Str_numero_folio_valeur.ToString.Remove(0, 6)
-                                                        Str_numero_folio_valeur = Str_numero_folio_valeur.ToString.Remove(3, Str_numero_folio_valeur.Length - 3)
+                                                        Str_numero_folio_valeur = Str_numero_folio_valeur.Remove(0, 6)
+                                                        Str_numero_folio_valeur = Str_numero_folio_valeur.Remove(3, Str_numero_folio_valeur.Length - 3)
                                                         Dim Str_nom_folio_valeur As String = Treeview_folios.Nodes(i).Nodes(t).Text
                                                         '==============try=========
-                                                        Str_nom_folio_valeur = Str_nom_folio_valeur.ToString.Remove(0, 12)
+                                                        Str_nom_folio_valeur = Str_nom_folio_valeur.Remove(0, 12)
 
                                                         '==========récupération des données sommaire et folios
                                                         Dim my_class_Function_DRANERO As New Class_Fichier_Ini
@@ -1170,8 +1160,6 @@ Public Class Class_Outils_Schema
                         str_attribut_no = "00" & str_attribut_no
                     ElseIf str_attribut_no < 100 Then
                         str_attribut_no = "0" & str_attribut_no
-                    ElseIf str_attribut_no < 1000 Then
-                        str_attribut_no = str_attribut_no
                     End If
                     '=================<></>
                     Dim rep As String = "REP_" & str_attribut_no
@@ -1192,7 +1180,7 @@ Public Class Class_Outils_Schema
                     Dim bornesstr As String = MyDatagridview.Item("REPERE_RACCORDEMENT", i).Value
                     '==============================================<<
 
-                    If descriptionstr <> Nothing Then descriptionstr = descriptionstr.ToString.Replace("#", "")
+                    If descriptionstr <> Nothing Then descriptionstr = descriptionstr.Replace("#", "")
                     If nom_departstr = Nothing Then nom_departstr = ""
                     If descriptionstr = Nothing Then descriptionstr = ""
                     If typestr = Nothing Then typestr = ""
@@ -1218,13 +1206,13 @@ Public Class Class_Outils_Schema
                                     Try
                                         Using obj As DBObject = myTr.GetObject(ObjId, OpenMode.ForWrite, False, True)
                                             '====Modif 31-10-2013 ===
-                                            Dim Str As String = ""
+                                            Dim Str_Type_objet As String = ""
                                             Try
-                                                Str = obj.GetType().Name
+                                                Str_Type_objet = obj.GetType().Name
                                             Catch ex As Exception
 
                                             End Try
-                                            If Str = "BlockReference" Then
+                                            If Str_Type_objet = "BlockReference" Then
                                                 Using Ref As BlockReference = obj
                                                     Dim Str_namebloc As String = ""
                                                     '***Recup vrai nom depuis bloc dynamique
@@ -1304,14 +1292,14 @@ Public Class Class_Outils_Schema
                         Try
                             Using ent As DBObject = myTr.GetObject(ObjId, OpenMode.ForWrite, False, True)
                                 '====Modif 31-10-2013 ===
-                                Dim Str As String = ""
+                                Dim Str_Type_objet As String = ""
                                 Try
-                                    Str = ent.GetType().Name
+                                    Str_Type_objet = ent.GetType().Name
                                 Catch ex As Exception
 
                                 End Try
                                 ' Récupération de l'entite
-                                If Str = "BlockReference" Then
+                                If Str_Type_objet = "BlockReference" Then
                                     Using Blockreference As BlockReference = ent
                                         '***Definition du vrai nom
                                         Dim Str_name As String = ""
@@ -1353,8 +1341,8 @@ Public Class Class_Outils_Schema
                 '=======Numero folio=========<<
                 Dim Str_numero_folio_valeur As String = Treeview_folios.Nodes(i).Nodes(t).Text
                 '==============try=========
-                Str_numero_folio_valeur = Str_numero_folio_valeur.ToString.Remove(0, 6)
-                Str_numero_folio_valeur = Str_numero_folio_valeur.ToString.Remove(3, Str_numero_folio_valeur.Length - 3)
+                Str_numero_folio_valeur = Str_numero_folio_valeur.Remove(0, 6)
+                Str_numero_folio_valeur = Str_numero_folio_valeur.Remove(3, Str_numero_folio_valeur.Length - 3)
                 '=========================<<
                 Dim Str_nom_folio As String = ""
                 Dim my_form_jdb As New Form_JDB_Schema_Elec
@@ -1375,24 +1363,24 @@ Public Class Class_Outils_Schema
                     End If
 
                 End If
-                Using my_class_teigha_schema As New Class_Outils_Schema
+                Using my_class_Outils_Schema As New Class_Outils_Schema
                     ' Sheets 000 and 001 are never renamed, so their name attribute keeps whatever
                     ' it holds.
                     If Str_numero_folio_valeur <> "000" Then
                         If Str_numero_folio_valeur <> "001" Then
-                            my_class_teigha_schema.Mise_a_jour_informations_nom_du_folio(db, Str_nom_folio, Handel_folio)
+                            my_class_Outils_Schema.Mise_a_jour_informations_nom_du_folio(db, Str_nom_folio, Handel_folio)
                         End If
                     End If
                 End Using
             Next
         Next
     End Sub
-    Public Sub Reperer_Elements(ByRef db As Database, Str_Type_element As Type_element_a_reperer, Optional RadioButton_lettre As RadioButton = Nothing, Optional CheckBox_folio As CheckBox = Nothing, Optional TextBox_Texte As TextBox = Nothing, Optional RadioButton_numero As RadioButton = Nothing)
+    Public Sub Reperer_Elements(ByRef db As Database, Type_element As Type_element_a_reperer, Optional RadioButton_lettre As RadioButton = Nothing, Optional CheckBox_folio As CheckBox = Nothing, Optional TextBox_Texte As TextBox = Nothing, Optional RadioButton_numero As RadioButton = Nothing)
         Dim Reperage_en_fonction_JDB As Boolean = False
         ' Prot_Sous_JDB uses the protection blocks and labels, but numbers them by Y groups
         ' instead of the general sequence.
-        If Str_Type_element = Type_element_a_reperer.Prot_Sous_JDB Then
-            Str_Type_element = Type_element_a_reperer.Protections
+        If Type_element = Type_element_a_reperer.Prot_Sous_JDB Then
+            Type_element = Type_element_a_reperer.Protections
             Reperage_en_fonction_JDB = True
         End If
         '====== recup variables====
@@ -1404,7 +1392,7 @@ Public Class Class_Outils_Schema
         MyDatagridview.Columns.Add("Column_Liste", "Column_Liste")
         Dim my_class_Function_DRANERO As New Class_Fichier_Ini
         my_class_Function_DRANERO.Function_Open_DATAGRDIVEIW_Fichier_INI_XML("SHEMA-ELEC-REPERE-ELEMENTS", MyDatagridview)
-        Ajouter_datagridview_varible_bloc_DRANERO_Elements(MyDatagridview, Str_Type_element)
+        Ajouter_datagridview_varible_bloc_DRANERO_Elements(MyDatagridview, Type_element)
 
         '==========================creation liste Bloc
         Dim Liste_Bloc As New DataGridView
@@ -1416,23 +1404,23 @@ Public Class Class_Outils_Schema
         Liste_Bloc.Columns.Add("Column_Nom", "Column_Nom")
         Liste_Bloc.Columns.Add("Column_Equivalence", "Column_Equivalence")
         '=========================
-        Teigha_Creation_datagriview_liste_bloc(db, MyDatagridview, Liste_Bloc, Str_Type_element)
+        Teigha_Creation_datagriview_liste_bloc(db, MyDatagridview, Liste_Bloc, Type_element)
         If Reperage_en_fonction_JDB = True Then
             Reperer_Protections_en_fonction_JDB(Liste_Bloc)
         Else
-            If Str_Type_element = Type_element_a_reperer.Indice_Folio Then
-                Reperer_Indice_folio(Liste_Bloc, Str_Type_element)
-            ElseIf Str_Type_element = Type_element_a_reperer.Nbre_folios Then
-                Reperer_Nombre_folio(Liste_Bloc, Str_Type_element)
-            ElseIf Str_Type_element = Type_element_a_reperer.Bornes Or Str_Type_element = Type_element_a_reperer.Folios Or Str_Type_element = Type_element_a_reperer.Bornes_Type_2 Then
-                Reperer_Par_Numero(Liste_Bloc, Str_Type_element)
+            If Type_element = Type_element_a_reperer.Indice_Folio Then
+                Reperer_Indice_folio(Liste_Bloc, Type_element)
+            ElseIf Type_element = Type_element_a_reperer.Nbre_folios Then
+                Reperer_Nombre_folio(Liste_Bloc, Type_element)
+            ElseIf Type_element = Type_element_a_reperer.Bornes Or Type_element = Type_element_a_reperer.Folios Or Type_element = Type_element_a_reperer.Bornes_Type_2 Then
+                Reperer_Par_Numero(Liste_Bloc, Type_element)
             Else
                 Reperer_Elements(Liste_Bloc, RadioButton_lettre, CheckBox_folio, TextBox_Texte, RadioButton_numero)
             End If
         End If
         ' The element grid holds both the handles and the new labels. Only attributes whose label
         ' matches the requested type are written.
-        Save_description_bloc_attributs_carnet_cable(db, Liste_Bloc, MyDatagridview, Str_Type_element)
+        Save_description_bloc_attributs_carnet_cable(db, Liste_Bloc, MyDatagridview, Type_element)
     End Sub
     Private Sub Trie_Colonne_X_et_Y_Liste_Element(ByRef My_DataGridView_Liste_Element As DataGridView)
         Dim Datable As Object = New DataTable
@@ -1458,9 +1446,9 @@ Public Class Class_Outils_Schema
 
         My_DataGridView_Liste_Element.DataSource = (Datable)
     End Sub
-    Private Sub Reperer_Nombre_folio(My_DataGridView_Liste_Element As DataGridView, Str_Elements_a_recuperer As Type_element_a_reperer)
+    Private Sub Reperer_Nombre_folio(My_DataGridView_Liste_Element As DataGridView, Type_element As Type_element_a_reperer)
         Dim Str_equivalent As String = ""
-        If Str_Elements_a_recuperer = Type_element_a_reperer.Nbre_folios Then
+        If Type_element = Type_element_a_reperer.Nbre_folios Then
             Str_equivalent = "Repère - Nombre Folio"
         End If
         ' One less than the number of nodes under Noeud_Folios, because
@@ -1476,8 +1464,8 @@ Public Class Class_Outils_Schema
             End If
         Next
     End Sub
-    Private Sub Reperer_Indice_folio(My_DataGridView_Liste_Element As DataGridView, Str_Elements_a_recuperer As Type_element_a_reperer)
-        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Str_Elements_a_recuperer)
+    Private Sub Reperer_Indice_folio(My_DataGridView_Liste_Element As DataGridView, Type_element As Type_element_a_reperer)
+        Dim Str_equivalent As String = Equivalent_DRANERO_Element_a_reperer(Type_element)
         Dim indice As String = ""
         For i = 0 To Form_Schema_Elec.DataGridView_Indice.RowCount - 1
             ' Same rule as in Mise_a_jour_sommaire for finding the current revision, but the
@@ -1495,13 +1483,13 @@ Public Class Class_Outils_Schema
             End If
         Next
     End Sub
-    Private Sub Reperer_Par_Numero(My_DataGridView_Liste_Element As DataGridView, Str_Elements_a_recuperer As Type_element_a_reperer)
+    Private Sub Reperer_Par_Numero(My_DataGridView_Liste_Element As DataGridView, Type_element As Type_element_a_reperer)
         Dim Str_equivalent As String = ""
-        If Str_Elements_a_recuperer = Type_element_a_reperer.Bornes Then
+        If Type_element = Type_element_a_reperer.Bornes Then
             Str_equivalent = "Repère - Bornes"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Bornes_Type_2 Then
+        ElseIf Type_element = Type_element_a_reperer.Bornes_Type_2 Then
             Str_equivalent = "Repère - Bornes Type 2"
-        ElseIf Str_Elements_a_recuperer = Type_element_a_reperer.Folios Then
+        ElseIf Type_element = Type_element_a_reperer.Folios Then
             Str_equivalent = "Repère - Folios"
         End If
         ' "#" makes each number go on its own line, because
@@ -1521,7 +1509,7 @@ Public Class Class_Outils_Schema
         Dim Int_repere As Integer = 1
         For i = 0 To My_DataGridView_Liste_Element.Rows.Count - 1
             If My_DataGridView_Liste_Element.Item("Column_Equivalence", i).Value = Str_equivalent Then
-                Dim Int_Nombre_warning As Integer = 0 'repere vaut valeur de int_nombre_warning -1 soit repere "1"" vaut 0
+                Dim Int_Nombre_reperes_supplementaires As Integer = 0 'repere vaut valeur de Int_Nombre_reperes_supplementaires -1 soit repere "1"" vaut 0
                 '========Si borne verifie par exemple si borne avec bae..
                 If Str_equivalent = "Repère - Bornes" Or Str_equivalent = "Repère - Bornes Type 2" Then
                     Dim str_bloc As String = My_DataGridView_Liste_Element.Item("Column_Nom", i).Value
@@ -1530,26 +1518,26 @@ Public Class Class_Outils_Schema
                     ' conversion error.
                     Dim dernier_charactere As String = str_bloc.Chars(str_bloc.Length - 1)
                     Try
-                        Int_Nombre_warning = Convert.ToInt32(dernier_charactere)
+                        Int_Nombre_reperes_supplementaires = Convert.ToInt32(dernier_charactere)
                     Catch
-                        Int_Nombre_warning = 0
+                        Int_Nombre_reperes_supplementaires = 0
                     End Try
                     ' Resulting count of labels: a name ending in 1 or 2 gets two numbers, 3 gets
                     ' three, 4 gets four, and a name with no digit gets one. "BAES" and "TENSION"
                     ' in the name each add two more. For example, RAC_BORNES_+_BAES_+_P._TENSION_2
                     ' gets 1 + 2 + 2 = 5, so it takes six numbers.
-                    If Int_Nombre_warning = 1 Then
-                        Int_Nombre_warning = Int_Nombre_warning + 1
+                    If Int_Nombre_reperes_supplementaires = 1 Then
+                        Int_Nombre_reperes_supplementaires = Int_Nombre_reperes_supplementaires + 1
                     End If
-                    Int_Nombre_warning = Int_Nombre_warning - 1
+                    Int_Nombre_reperes_supplementaires = Int_Nombre_reperes_supplementaires - 1
                     If InStr(str_bloc, "BAES") > 0 Then
-                        Int_Nombre_warning = Int_Nombre_warning + 2
+                        Int_Nombre_reperes_supplementaires = Int_Nombre_reperes_supplementaires + 2
                     End If
                     If InStr(str_bloc, "TENSION") > 0 Then
-                        Int_Nombre_warning = Int_Nombre_warning + 2
+                        Int_Nombre_reperes_supplementaires = Int_Nombre_reperes_supplementaires + 2
                     End If
                 End If
-                If Int_Nombre_warning < 1 Then
+                If Int_Nombre_reperes_supplementaires < 1 Then
                     My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = Int_repere
                     Int_repere = Int_repere + 1
                 Else
@@ -1557,8 +1545,8 @@ Public Class Class_Outils_Schema
                     ' Loop l = 0 to n gives n + 1 consecutive numbers joined by the delimiter.
                     ' With " - ", a RAC_BORNES_2 followed by an ELEM_BORNE gives "1 - 2" and then
                     ' "3". Int_repere carries on across all rows, folios included.
-                    For l = 0 To Int_Nombre_warning
-                        If l <> Int_Nombre_warning Then
+                    For l = 0 To Int_Nombre_reperes_supplementaires
+                        If l <> Int_Nombre_reperes_supplementaires Then
                             My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = My_DataGridView_Liste_Element.Item("Column_Repere", i).Value & Int_repere & my_delimiteur
                         Else
                             My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = My_DataGridView_Liste_Element.Item("Column_Repere", i).Value & Int_repere
@@ -1602,10 +1590,10 @@ Public Class Class_Outils_Schema
     End Function
     Private Sub Reperer_Elements(My_DataGridView_Liste_Element As DataGridView, RadioButton_lettre As RadioButton, CheckBox_folio As CheckBox, TextBox_Texte As TextBox, RadioButton_numero As RadioButton)
         Try
-            Dim string_number_value As Integer
+            Dim Int_valeur_numero As Integer
             Dim str_Lettre_value As String = ""
-            string_number_value = Form_Schema_Elec.My_Form_Parametre.NumericUpDown_debut_Reperage.Value
-            Dim Int_13nombre_imade_str As Integer = 0
+            Int_valeur_numero = Form_Schema_Elec.My_Form_Parametre.NumericUpDown_debut_Reperage.Value
+            Dim Int_numero_folio As Integer = 0
             For i = 0 To My_DataGridView_Liste_Element.Rows.Count - 1
 
 
@@ -1624,7 +1612,7 @@ Public Class Class_Outils_Schema
                         ' no prefix.
                         If CheckBox_folio.Checked Then
                             Dim new_str As String = IncrementString(str_Lettre_value)
-                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = Int_13nombre_imade_str & TextBox_Texte.Text & new_str.ToUpper
+                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = Int_numero_folio & TextBox_Texte.Text & new_str.ToUpper
                             str_Lettre_value = new_str
                         Else
                             Dim new_str As String = IncrementString(str_Lettre_value)
@@ -1634,17 +1622,17 @@ Public Class Class_Outils_Schema
 
                     Else
                         If CheckBox_folio.Checked Then
-                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = Int_13nombre_imade_str & TextBox_Texte.Text & string_number_value
-                            string_number_value = string_number_value + 1
+                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = Int_numero_folio & TextBox_Texte.Text & Int_valeur_numero
+                            Int_valeur_numero = Int_valeur_numero + 1
                         Else
-                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = TextBox_Texte.Text & string_number_value
-                            string_number_value = string_number_value + 1
+                            My_DataGridView_Liste_Element.Item("Column_Repere", i).Value = TextBox_Texte.Text & Int_valeur_numero
+                            Int_valeur_numero = Int_valeur_numero + 1
                         End If
                     End If
                 Else
-                    Int_13nombre_imade_str = Int_13nombre_imade_str + 1
+                    Int_numero_folio = Int_numero_folio + 1
                     If CheckBox_folio.Checked Then
-                        string_number_value = Form_Schema_Elec.My_Form_Parametre.NumericUpDown_debut_Reperage.Value
+                        Int_valeur_numero = Form_Schema_Elec.My_Form_Parametre.NumericUpDown_debut_Reperage.Value
                         str_Lettre_value = ""
                     End If
                 End If
@@ -1683,26 +1671,26 @@ Public Class Class_Outils_Schema
     ''' FDP_FOLIO row. The sheet frames then appear in the element list and mark where each sheet
     ''' starts.
     ''' </summary>
-    Private Sub Ajouter_datagridview_varible_bloc_DRANERO_Elements(ByRef MyDatagridview As DataGridView, Str_Type_element As Type_element_a_reperer)
-        If Str_Type_element = Type_element_a_reperer.Nbre_folios Then
+    Private Sub Ajouter_datagridview_varible_bloc_DRANERO_Elements(ByRef MyDatagridview As DataGridView, Type_element As Type_element_a_reperer)
+        If Type_element = Type_element_a_reperer.Nbre_folios Then
             'Repere nombre de folio
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "NBRF", "Repère - Nombre Folio")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_PDG", "NBRF", "Repère - Nombre Folio")
         End If
-        If Str_Type_element = Type_element_a_reperer.Indice_Folio Then
+        If Type_element = Type_element_a_reperer.Indice_Folio Then
             'repere indice folio
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "INDICE", "Repère - Indice Folio")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_PDG", "INDICE", "Repère - Indice Folio")
         End If
-        If Str_Type_element = Type_element_a_reperer.PDG Then
+        If Type_element = Type_element_a_reperer.PDG Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_PDG", "FOLIO", "Repère - Page de garde")
         End If
-        If Str_Type_element = Type_element_a_reperer.Folios Then
+        If Type_element = Type_element_a_reperer.Folios Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_PDG", "FOLIO", "Repère - Page de garde")
         End If
-        If Str_Type_element = Type_element_a_reperer.Protections Then
+        If Type_element = Type_element_a_reperer.Protections Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             'disjoncteur genre DIDF16AC2T
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "AP_DISJ_0", "REPERE", "Repère - Protections")
@@ -1791,7 +1779,7 @@ Public Class Class_Outils_Schema
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "AP_SECT_5_DIFF", "REPERE", "Repère - Protections")
 
 
-        ElseIf Str_Type_element = Type_element_a_reperer.Bornes_Type_2 Then
+        ElseIf Type_element = Type_element_a_reperer.Bornes_Type_2 Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "RAC_BORNES_+_BAES_+_P._TENSION_TYPE_2_1", "NUMERO", "Repère - Bornes Type 2")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "RAC_BORNES_+_BAES_TYPE_2_1", "NUMERO", "Repère - Bornes Type 2")
@@ -1806,7 +1794,7 @@ Public Class Class_Outils_Schema
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "RAC_BORNES_+_BAES_TYPE_2_4", "NUMERO", "Repère - Bornes Type 2")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "RAC_BORNES_TYPE_2_4", "NUMERO", "Repère - Bornes Type 2")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_TYPE_2_BORNE", "NUMERO", "Repère - Bornes Type 2")
-        ElseIf Str_Type_element = Type_element_a_reperer.Bornes Then
+        ElseIf Type_element = Type_element_a_reperer.Bornes Then
             '=======================
             'REPERE DES BORNES"
             '=======================
@@ -1837,7 +1825,7 @@ Public Class Class_Outils_Schema
             'reaperage vrai borne
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_BORNE", "NUMERO", "Repère - Bornes")
 
-        ElseIf Str_Type_element = Type_element_a_reperer.Bobine_MX Then
+        ElseIf Type_element = Type_element_a_reperer.Bobine_MX Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ADD_BOBINE_MX_0", "REPERE", "Repère - Bobine MX")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ADD_BOBINE_MX_1", "REPERE", "Repère - Bobine MX")
@@ -1845,7 +1833,7 @@ Public Class Class_Outils_Schema
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ADD_BOBINE_MX_3", "REPERE", "Repère - Bobine MX")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ADD_BOBINE_MX_2", "REPERE", "Repère - Bobine MX")
 
-        ElseIf Str_Type_element = Type_element_a_reperer.Telerupteur Then
+        ElseIf Type_element = Type_element_a_reperer.Telerupteur Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_TELERUPTEUR_0", "REPERE", "Repère - Telerupteurs")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_TELERUPTEUR_1", "REPERE", "Repère - Telerupteurs")
@@ -1855,7 +1843,7 @@ Public Class Class_Outils_Schema
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEMGEN_TELERUPTEUR_2", "REPERE", "Repère - Telerupteurs")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEMGEN_TELERUPTEUR_3", "REPERE", "Repère - Telerupteurs")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEMGEN_TELERUPTEUR_4", "REPERE", "Repère - Telerupteurs")
-        ElseIf Str_Type_element = Type_element_a_reperer.Contacteur Then
+        ElseIf Type_element = Type_element_a_reperer.Contacteur Then
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "FDP_FOLIO", "FOLIO", "Repère - Folios")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_CONTACTEUR_0", "REPERE", "Repère - Contacteurs")
             Ajouter_datagridview_varible_Cartouche(MyDatagridview, "ELEM_CONTACTEUR_1", "REPERE", "Repère - Contacteurs")
@@ -1912,22 +1900,22 @@ Public Class Class_Outils_Schema
                     Dim Str_nom_folio As String = ""
                     Dim Str_numero_folio As String = ""
                     ' Each sheet row triggers its own model-space read to get its name and number.
-                    Str_informations_nom_folio(db, Str_handle, Str_nom_folio, Str_numero_folio)
+                    Importations_informations_nom_folio(db, Str_handle, Str_nom_folio, Str_numero_folio)
                     If Str_numero_folio = "" Then
                         Str_numero_folio = "xxx"
                     Else
                         ' Sheet numbers are padded to three digits because the tree text is parsed
                         ' back by fixed position. A missing number shows as "xxx", and numbers of
                         ' three characters or more are left as they are.
-                        If Str_numero_folio.Count = "2" Then
+                        If Str_numero_folio.Length = 2 Then
                             Str_numero_folio = "0" & Str_numero_folio
-                        ElseIf Str_numero_folio.Count = "1" Then
+                        ElseIf Str_numero_folio.Length = 1 Then
                             Str_numero_folio = "00" & Str_numero_folio
                         End If
                     End If
                     ' The node key is the frame handle, and the text format "Folio nnn - Name" is
                     ' the one parsed back by fixed offsets.
-                    Dim arbre_folio As TreeNode = My_treeview.Nodes("Noeud_Folios").Nodes.Add(Str_handle, "Folio " & Str_numero_folio & " - " & Str_nom_folio)
+                    My_treeview.Nodes("Noeud_Folios").Nodes.Add(Str_handle, "Folio " & Str_numero_folio & " - " & Str_nom_folio)
                 ElseIf Str_equivalent = "Repère - Page de garde" Then
                     My_treeview.Nodes("Noeud_Folios").Nodes.Add(Str_handle, "Folio 000 - Page de garde")
                 End If
@@ -2082,9 +2070,9 @@ Public Class Class_Outils_Schema
                                     '==========Ajout 10-11-2014 deplacement des view================
                                     For Each ObjId As ObjectId In myBlockTableRec
                                         Using obj As DBObject = myT.GetObject(ObjId, OpenMode.ForWrite, False, True)
-                                            Dim Str As String = ""
+                                            Dim Str_Type_objet As String = ""
                                             Try
-                                                Str = obj.GetType().Name
+                                                Str_Type_objet = obj.GetType().Name
                                             Catch ex As Exception
 
                                             End Try
@@ -2094,7 +2082,7 @@ Public Class Class_Outils_Schema
                                             Dim double_Xmax As Double = Bounding_bloc(2)
                                             Dim double_Ymax As Double = Bounding_bloc(3)
                                             '*****Modification données 30-01
-                                            If Str = "Viewport" Then
+                                            If Str_Type_objet = "Viewport" Then
                                                 Using Monview As Viewport = obj
                                                     Try
                                                         ' Locked viewports reject changes to their view, so
@@ -2144,9 +2132,9 @@ Public Class Class_Outils_Schema
                                     '==========Ajout 10-11-2014 deplacement des view================
                                     For Each ObjId As ObjectId In myBlockTableRec
                                         Using obj As DBObject = myT.GetObject(ObjId, OpenMode.ForWrite, False, True)
-                                            Dim Str As String = ""
+                                            Dim Str_Type_objet As String = ""
                                             Try
-                                                Str = obj.GetType().Name
+                                                Str_Type_objet = obj.GetType().Name
                                             Catch ex As Exception
 
                                             End Try
@@ -2156,13 +2144,10 @@ Public Class Class_Outils_Schema
                                             Dim double_Xmax As Double = Bounding_bloc(2)
                                             Dim double_Ymax As Double = Bounding_bloc(3)
                                             '*****Modification données 30-01
-                                            If Str = "Viewport" Then
+                                            If Str_Type_objet = "Viewport" Then
                                                 Using Monview As Viewport = obj
                                                     Try
                                                         Monview.Locked = False
-                                                        Dim double_Xcenter As Double = (double_Xmin + double_Xmax) / 2.0
-                                                        Dim double_ycenter As Double = (double_Ymin + double_Ymax) / 2.0
-                                                        Dim My_point_center As New Point2d(double_Xcenter, double_ycenter)
                                                         Dim double_Height_Viewport As Double = Monview.Height
                                                         Dim double_Width_Viewport As Double = Monview.Width
                                                         Dim double_Width_Bloc As Double = double_Xmax - double_Xmin
@@ -2173,10 +2158,8 @@ Public Class Class_Outils_Schema
                                                         ' For example, a 400 x 280 viewport and an 840 x 594
                                                         ' frame at 95 % give ratios 0.476 and 0.471, so the
                                                         ' scale is 0.471 × 0.95 ≈ 0.448.
-                                                        Dim double_Ratio_x_calcul As Double = double_Width_Bloc / double_Width_Viewport
-                                                        Dim double_Ratio_y_calcul As Double = double_Height_Bloc / double_Height_Viewport
-                                                        double_Ratio_x_calcul = double_Width_Viewport / double_Width_Bloc
-                                                        double_Ratio_y_calcul = double_Height_Viewport / double_Height_Bloc
+                                                        Dim double_Ratio_x_calcul As Double = double_Width_Viewport / double_Width_Bloc
+                                                        Dim double_Ratio_y_calcul As Double = double_Height_Viewport / double_Height_Bloc
                                                         Dim double_Pourcentage_form As Double = Form_Schema_Elec.My_Form_Parametre.NumericUpDown_Pourcentage_Fenetres.Value / 100
                                                         If double_Ratio_x_calcul < double_Ratio_y_calcul Then
                                                             Monview.CustomScale = double_Ratio_x_calcul * double_Pourcentage_form
@@ -2282,13 +2265,6 @@ Public Class Class_Outils_Schema
                     For Each ObjId As ObjectId In myBtr
                         Try
                             Using ent As DBObject = myTr.GetObject(ObjId, OpenMode.ForRead, False, True)
-                                Dim Str As String = ""
-                                '====Modif 31-10-2013 ===
-                                Try
-                                    Str = ent.GetType().Name
-                                Catch ex As Exception
-
-                                End Try
                                 ' Récupération de l'entite
                                 If ent.Handle.ToString = Str_Handle Then
                                     Using Blockreference As BlockReference = ent
