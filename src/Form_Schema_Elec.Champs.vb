@@ -51,9 +51,7 @@ Partial Public Class Form_Schema_Elec
    Dim liste_copier
    Dim colonne_copier
    ''' <summary>
-   ''' Each of the three names has its own As clause. nbre_de_copie and int_row_ligne_copier start
-   ''' at 0 and bool_open_dwg starts at False, so a stored 0 cannot be told apart from "never set"
-   ''' by these fields alone.
+   ''' Starts at 0, so a stored 0 cannot be told apart from "never set" by this field alone.
    ''' </summary>
    Dim nbre_de_copie As Integer
 

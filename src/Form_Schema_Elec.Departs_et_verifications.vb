@@ -29,11 +29,9 @@ Partial Public Class Form_Schema_Elec
         bool_effacer_ligne = True
         Dim Class_Outils As New Class_Outils
         Class_Outils.Effacer_Ligne_Datagridview(DataGridView_Départs)
-        Dim rect As Rectangle
-        rect = panel1.Bounds
         ' Resizing the device to the panel bounds and updating it repaints the drawing after the
         ' row and its blocks change.
-        hDevice.OnSize(rect)
+        hDevice.OnSize(panel1.Bounds)
         hDevice.Update()
         bool_effacer_ligne = False
     End Sub
@@ -149,12 +147,11 @@ Partial Public Class Form_Schema_Elec
                         If DataGridView_Départs(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.Gray Then
                             Dim Form_JDB_Schema_Elec As New Form_JDB_Schema_Elec
 
-                            Dim jdb_Schema_Jdb As New Class_Read_Save_Schema
+                            Dim class_read_schema As New Class_Read_Save_Schema
                             Dim Handle_folio = DataGridView_Départs.Item("HANDLE_DEPART", e.RowIndex).Value
-                            jdb_Schema_Jdb.Read_Schema_pour_remplir_datagridview_JDB(db, Handle_folio, Form_JDB_Schema_Elec, Nothing)
+                            class_read_schema.Read_Schema_pour_remplir_datagridview_JDB(db, Handle_folio, Form_JDB_Schema_Elec, Nothing)
 
-                            Dim response = Form_JDB_Schema_Elec.ShowDialog()
-                            If response = Windows.Forms.DialogResult.OK Then
+                            If Form_JDB_Schema_Elec.ShowDialog() = Windows.Forms.DialogResult.OK Then
                                 'modification JDB
                                 Bool_modification_du_dwg = True
                                 Modification_schema_JDB(Form_JDB_Schema_Elec, Handle_folio)
@@ -164,9 +161,7 @@ Partial Public Class Form_Schema_Elec
                 End Select
                 ' The view is redrawn after every click on a data row, whichever column was
                 ' clicked.
-                Dim rect As Rectangle
-                rect = panel1.Bounds
-                hDevice.OnSize(rect)
+                hDevice.OnSize(panel1.Bounds)
                 hDevice.Update()
             End If
         End If
@@ -255,9 +250,7 @@ Partial Public Class Form_Schema_Elec
 
     Private Sub DataGridView_Indice_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView_Indice.CellEnter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -268,9 +261,7 @@ Partial Public Class Form_Schema_Elec
     ''' </summary>
     Private Sub TextBox_numero_plan_Enter(sender As Object, e As EventArgs) Handles TextBox_numero_plan.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -278,18 +269,14 @@ Partial Public Class Form_Schema_Elec
 
     Private Sub TextBox_ss_titre_plan_Enter(sender As Object, e As EventArgs) Handles TextBox_ss_titre_plan.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
 
     Private Sub TextBox_titre_plan_Enter(sender As Object, e As EventArgs) Handles TextBox_titre_plan.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -297,44 +284,34 @@ Partial Public Class Form_Schema_Elec
 
     Private Sub TextBox_ss_titre_affaire_Enter(sender As Object, e As EventArgs) Handles TextBox_ss_titre_affaire.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
 
     Private Sub TextBox_titre_affaire_Enter(sender As Object, e As EventArgs) Handles TextBox_titre_affaire.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
 
     Private Sub TextBox_service_client_Enter(sender As Object, e As EventArgs) Handles TextBox_service_client.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
     Private Sub TextBox_nom_client_Enter(sender As Object, e As EventArgs) Handles TextBox_nom_client.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
 
     Private Sub TextBox_numero_affaire_Enter(sender As Object, e As EventArgs) Handles TextBox_numero_affaire.Enter
         If bool_open_dwg = True Then
-            Dim rect As Rectangle
-            rect = panel1.Bounds
-            hDevice.OnSize(rect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -342,9 +319,7 @@ Partial Public Class Form_Schema_Elec
         If bool_open_dwg = True Then
             ' Switching tabs only repaints when the grid has been modified.
             If bool_modif_Datagridview = True Then
-                Dim rect As Rectangle
-                rect = panel1.Bounds
-                hDevice.OnSize(rect)
+                hDevice.OnSize(panel1.Bounds)
                 hDevice.Update()
             End If
         End If
@@ -407,8 +382,8 @@ Partial Public Class Form_Schema_Elec
     End Function
 
     Private Sub Verifier_description_egale_type(Bool_afficher_message As Boolean)
-        Dim I As Integer
-        I = 0
+        Dim Int_nbre_erreurs As Integer
+        Int_nbre_erreurs = 0
         If ToolStripMenuItem_Descrption_Type_Verif.Checked = True Then
             For a = 0 To DataGridView_Départs.RowCount - 1
                 Dim Str_type_protection As String
@@ -424,7 +399,7 @@ Partial Public Class Form_Schema_Elec
                         ' read exactly "Mono", "Tétra", "Tri" or "Uni+Neutre" to pass.
                         If Str_type_protection <> Str_Commentaire_modif Then
                             DataGridView_Départs.Item("TYPE_PROTECTION", a).Style.BackColor = Color.LightCoral
-                            I = I + 1
+                            Int_nbre_erreurs = Int_nbre_erreurs + 1
                         End If
                     End If
                 End If
@@ -433,7 +408,7 @@ Partial Public Class Form_Schema_Elec
         End If
 
         If Bool_afficher_message = True AndAlso ToolStripMenuItem_Descrption_Type_Verif.Checked = True Then
-            If I = 0 Then
+            If Int_nbre_erreurs = 0 Then
                 MsgBox("Aucune Erreur trouvée", vbInformation, "DRANERO-AppliCAD")
             Else
                 MsgBox("Erreur type de protection trouvée, indiqué en rouge dans le tableau", vbInformation, "DRANERO-AppliCAD")

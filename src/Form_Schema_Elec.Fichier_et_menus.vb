@@ -62,9 +62,9 @@ Partial Public Class Form_Schema_Elec
     Private Sub Note_de_calcul_Model_DRANERO()
         Active_Progress_bar()
         If SaveFileDialog_Excel.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            Dim Class_schema As New Class_Outils
+            Dim Class_outil As New Class_Outils
             ' Vérification que le fichier Excel n'est pas déjà ouvert!
-            If Class_schema.FileInUse(SaveFileDialog_Excel.FileName) = False Then
+            If Class_outil.FileInUse(SaveFileDialog_Excel.FileName) = False Then
                 Try
                     Using Class_teigha As New Class_DRANERO_Teigha
                         Dim Class_DRANERO_Brasanix As New Class_Logiciel_DRANERO_Brasanix
@@ -379,7 +379,6 @@ Partial Public Class Form_Schema_Elec
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
         Nouveau()
 
-        ' Verification qu'un fichier excel est déjà ouvert!
         Dim Form_DRANERO_Excel_Schema As New Form_Excel_Schema
         If Form_DRANERO_Excel_Schema.ShowDialog = Windows.Forms.DialogResult.OK Then
             Creation_Schema_a_partir_excel(Form_DRANERO_Excel_Schema)
@@ -388,10 +387,9 @@ Partial Public Class Form_Schema_Elec
             bool_open_dwg = True
         End If
     End Sub
-    Private Sub sauvegarde()
+    Private Sub Nouveau_schema_depuis_excel()
         Nouveau()
 
-        ' Verification qu'un fichier excel est déjà ouvert!
         Dim Form_DRANERO_Excel_Schema As New Form_Excel_Schema
         If Form_DRANERO_Excel_Schema.ShowDialog = Windows.Forms.DialogResult.OK Then
             Creation_Schema_a_partir_excel(Form_DRANERO_Excel_Schema)
@@ -409,55 +407,54 @@ Partial Public Class Form_Schema_Elec
         ' Drop coordinates come in screen units. They must be converted to grid client coordinates
         ' before HitTest can find the target row.
         Dim p As Point = DataGridView_Départs.PointToClient(New Point(e.X, e.Y))
-        Dim ButtonIndex As Integer = DataGridView_Départs.HitTest(p.X, p.Y).RowIndex
+        Dim Int_ligne As Integer = DataGridView_Départs.HitTest(p.X, p.Y).RowIndex
         ' Rows whose NOM_DEPART cell is gray are busbar (JDB) rows. A drop onto one of them
         ' changes nothing.
-        If DataGridView_Départs.Item("NOM_DEPART", ButtonIndex).Style.BackColor = Color.Gray Then
+        If DataGridView_Départs.Item("NOM_DEPART", Int_ligne).Style.BackColor = Color.Gray Then
             ' cellule JDB
         Else
             ' Seven slots, indexes 0 to 6, one per column filled below.
             Dim ListeCellule(6) As Object
             Select Case e.Data.GetType.ToString
                 Case "System.Windows.Forms.DataObject" 'Manage File Drop
-                    Dim zz = e.Data.GetData("FileDrop")
                     ' The FileDrop payload is read as an array whose entries 0 to 6 fill
-                    ' NOM_DEPART, CABLE, TYPE_PROTECTION's neighbours and the rest in the fixed
-                    ' order below. Changing the column order here changes the meaning of the
+                    ' NOM_DEPART, CABLE, TYPE_CABLE, DESCRIPTION, PUISSANCE, LONGUEUR and
+                    ' COMMENTAIRE, in the fixed order below. Changing the column order here changes the meaning of the
                     ' dropped data.
                     ListeCellule = e.Data.GetData("FileDrop")
-                    DataGridView_Départs.Item("NOM_DEPART", ButtonIndex).Value = ListeCellule(0)
-                    DataGridView_Départs.Item("CABLE", ButtonIndex).Value = ListeCellule(1)
-                    DataGridView_Départs.Item("TYPE_CABLE", ButtonIndex).Value = ListeCellule(2)
-                    DataGridView_Départs.Item("DESCRIPTION", ButtonIndex).Value = ListeCellule(3)
-                    DataGridView_Départs.Item("PUISSANCE", ButtonIndex).Value = ListeCellule(4)
-                    DataGridView_Départs.Item("LONGUEUR", ButtonIndex).Value = ListeCellule(5)
-                    DataGridView_Départs.Item("COMMENTAIRE", ButtonIndex).Value = ListeCellule(6)
+                    DataGridView_Départs.Item("NOM_DEPART", Int_ligne).Value = ListeCellule(0)
+                    DataGridView_Départs.Item("CABLE", Int_ligne).Value = ListeCellule(1)
+                    DataGridView_Départs.Item("TYPE_CABLE", Int_ligne).Value = ListeCellule(2)
+                    DataGridView_Départs.Item("DESCRIPTION", Int_ligne).Value = ListeCellule(3)
+                    DataGridView_Départs.Item("PUISSANCE", Int_ligne).Value = ListeCellule(4)
+                    DataGridView_Départs.Item("LONGUEUR", Int_ligne).Value = ListeCellule(5)
+                    DataGridView_Départs.Item("COMMENTAIRE", Int_ligne).Value = ListeCellule(6)
 
                     ' DATAGRIDVIEW DRANERO-BRASANIX
-                    If DataGridView_Départs.Item("TYPE_PROTECTION", ButtonIndex).Value = "" Then
+                    If DataGridView_Départs.Item("TYPE_PROTECTION", Int_ligne).Value = "" Then
                         ' Default protection values are only filled when TYPE_PROTECTION is still
                         ' empty and the "insert standard feeders" menu option is checked. A feeder
                         ' already configured keeps its protection.
                         If ToolStripMenuItem_Inserer_des_départs_types.Checked = True Then
                             ' COMMENTAIRE is compared in upper case, so "mono", "Mono" and "MONO"
                             ' all give "Mono".
-                            If DataGridView_Départs.Item("COMMENTAIRE", ButtonIndex).Value.ToString.ToUpper() = "MONO" Then
-                                DataGridView_Départs.Item("TYPE_PROTECTION", ButtonIndex).Value = "Mono"
+                            If DataGridView_Départs.Item("COMMENTAIRE", Int_ligne).Value.ToString.ToUpper() = "MONO" Then
+                                DataGridView_Départs.Item("TYPE_PROTECTION", Int_ligne).Value = "Mono"
                             End If
 
-                            If DataGridView_Départs.Item("COMMENTAIRE", ButtonIndex).Value.ToString.ToUpper() = "TETRA" Then
-                                DataGridView_Départs.Item("TYPE_PROTECTION", ButtonIndex).Value = "Tétra"
+                            If DataGridView_Départs.Item("COMMENTAIRE", Int_ligne).Value.ToString.ToUpper() = "TETRA" Then
+                                DataGridView_Départs.Item("TYPE_PROTECTION", Int_ligne).Value = "Tétra"
                             End If
 
                             ' The defaults are written only if MONO or TETRA was recognised. Any
                             ' other comment leaves the protection columns as they were.
-                            If Not (DataGridView_Départs.Item("TYPE_PROTECTION", ButtonIndex).Value = "") Then
+                            If Not (DataGridView_Départs.Item("TYPE_PROTECTION", Int_ligne).Value = "") Then
 
                                 ' Type de protection : Disjoncteur 
-                                DataGridView_Départs.Item("PROTECTION", ButtonIndex).Value = "Disjoncteur"
-                                DataGridView_Départs.Item("AMONT_RAC", ButtonIndex).Value = "Sur JDB Aval"
-                                DataGridView_Départs.Item("APRES_PROT", ButtonIndex).Value = "Aucun"
-                                DataGridView_Départs.Item("RACCORDEMENT", ButtonIndex).Value = "Bornes"
+                                DataGridView_Départs.Item("PROTECTION", Int_ligne).Value = "Disjoncteur"
+                                DataGridView_Départs.Item("AMONT_RAC", Int_ligne).Value = "Sur JDB Aval"
+                                DataGridView_Départs.Item("APRES_PROT", Int_ligne).Value = "Aucun"
+                                DataGridView_Départs.Item("RACCORDEMENT", Int_ligne).Value = "Bornes"
                             End If
                         End If
                     End If
@@ -624,8 +621,7 @@ Partial Public Class Form_Schema_Elec
         ' hDevice is only resized when a drawing is open.
         If bool_open_dwg = True Then
             ' Changement de l'interface teigha en fonction de la nouvelle presentation
-            Dim ClientRect As Drawing.Rectangle = panel1.Bounds
-            hDevice.OnSize(ClientRect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -705,9 +701,8 @@ Partial Public Class Form_Schema_Elec
             Modification_schema_JDB(Form_JDB_Schema_Elec_coller, Str_HANDLE_JDB_coller)
 
             ' Changement de l'interface teigha en fonction de la nouvelle presentation
-            Dim ClientRect As Drawing.Rectangle = panel1.Bounds
             ' The viewer is resized to the panel and redrawn so the changed busbar shows up.
-            hDevice.OnSize(ClientRect)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
 
         Else

@@ -97,41 +97,41 @@ Partial Public Class Form_Schema_Elec
         ' With On Error Resume Next, a failing cell read or insertion is skipped and the scan goes
         ' on, so a bad block does not stop later folios.
         On Error Resume Next
-        Dim Compteur_JDB As Integer
-        Dim Compteur_Départ As Integer
-        Dim Str As String
+        Dim Int_ligne_grille As Integer
+        Dim Int_ligne_excel As Integer
+        Dim Str_valeur_cellule As String
 
         Dim Bool_Ok_pour_on_sort As Boolean
 
 
         Insertion_Informatins_affaire(My_class_excel)
-        Compteur_JDB = 1
-        Compteur_Départ = 54
+        Int_ligne_grille = 1
+        Int_ligne_excel = 54
 
         Do
             'Numérote le folios traité
-            Insertion_JDB(My_class_excel, Compteur_Départ, Compteur_JDB)
+            Insertion_JDB(My_class_excel, Int_ligne_excel, Int_ligne_grille)
             'Récupération des informations dans excel des départs
-            Insertion_Départs(My_class_excel, Compteur_Départ, Compteur_JDB)
+            Insertion_Départs(My_class_excel, Int_ligne_excel, Int_ligne_grille)
 
-            ' Each block of départs takes 11 rows, and the rows after it are then checked for more
-            ' data. With the first block at row 54, the check covers rows 66 to 73; if any is
-            ' filled, the +1 below starts the next block at row 66, 12 rows after the previous
-            ' one.
-            Compteur_Départ = Compteur_Départ + 11
-            Compteur_JDB = Compteur_JDB + 1
+            ' Insertion_Départs hands the row back advanced by 9, and 11 more rows are skipped
+            ' before the rows after them are checked for data. With the first block at row 54, the
+            ' check covers rows 75 to 82; if any is filled, the +1 below starts the next block at
+            ' row 75, 21 rows after the previous one.
+            Int_ligne_excel = Int_ligne_excel + 11
+            Int_ligne_grille = Int_ligne_grille + 1
             Bool_Ok_pour_on_sort = True
             'Vérifie si à partir de l'endroit ou l'on vient de s'arreter il y a encore des informations 
-            For J = Compteur_Départ + 1 To Compteur_Départ + 8 Step 1
+            For J = Int_ligne_excel + 1 To Int_ligne_excel + 8 Step 1
 
                 ' Only columns 1 to 18 count as data. Exit For leaves only this column loop, so
                 ' the remaining rows are still read, but they cannot set the flag back to True.
                 For I = 1 To 18 Step 1
-                    Str = My_class_excel.oSheet.Cells(J, I).Value
+                    Str_valeur_cellule = My_class_excel.oSheet.Cells(J, I).Value
                     ' An empty cell reads as Nothing, and VB string comparison treats Nothing as
                     ' equal to "", so both tests skip an empty cell.
-                    If Str <> "" Then
-                        If Str <> Nothing Then
+                    If Str_valeur_cellule <> "" Then
+                        If Str_valeur_cellule <> Nothing Then
                             Bool_Ok_pour_on_sort = False
                             Exit For
                         End If
@@ -142,8 +142,8 @@ Partial Public Class Form_Schema_Elec
             Création_folios_ou_pdg_ou_sommaire_ou_carnet_cables(Class_Outils_Schema.Type_element_a_reperer.Folios, 1)
 
             If Bool_Ok_pour_on_sort = True Then Exit Do
-            Compteur_Départ = Compteur_Départ + 1
-        Loop While Compteur_Départ <= 1000
+            Int_ligne_excel = Int_ligne_excel + 1
+        Loop While Int_ligne_excel <= 1000
 
         Reperer(My_class_excel)
     End Sub
@@ -390,8 +390,8 @@ Partial Public Class Form_Schema_Elec
         Proposer_Enregistrement = Resultat
     End Function
     Private Function Save_DWG() As Boolean
-        ' bEnded starts True, and the result depends on Save_DB setting it to False on failure.
-        Dim bEnded As Boolean = True
+        ' Bool_save_ok starts True, and the result depends on Save_DB setting it to False on failure.
+        Dim Bool_save_ok As Boolean = True
 
         ' The Model layout is selected before the view location is stored and the database is
         ' saved.
@@ -402,16 +402,16 @@ Partial Public Class Form_Schema_Elec
         Using My_Class_DRANERO As New Class_DRANERO_Teigha
             My_Class_DRANERO.Save_localisation_view(db, hDevice)
 
-            My_Class_DRANERO.Save_DB(db, bEnded, OpenFileDialog_DWG)
+            My_Class_DRANERO.Save_DB(db, Bool_save_ok, OpenFileDialog_DWG)
 
-            If bEnded = True Then
+            If Bool_save_ok = True Then
                 Bool_modification_du_dwg = False
                 MsgBox(My.Resources.Sauvegarde_effectuée, MsgBoxStyle.Information, My.Resources.DRANERO_BrasaNix_Sauvegarde)
             Else
                 Bool_modification_du_dwg = True
             End If
         End Using
-        Return bEnded
+        Return Bool_save_ok
 
     End Function
 #End Region
@@ -467,9 +467,7 @@ Partial Public Class Form_Schema_Elec
         ' hDevice is Nothing until a drawing has been opened. Once one is, each paint resizes the
         ' device to the panel before redrawing.
         If hDevice IsNot Nothing Then
-            Dim rc As System.Drawing.Rectangle
-            rc = panel1.Bounds()
-            hDevice.OnSize(rc)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
     End Sub
@@ -506,9 +504,7 @@ Partial Public Class Form_Schema_Elec
         ' The panel is redrawn after the long operation, and Activate gives focus back to the form
         ' after the message box.
         If hDevice IsNot Nothing Then
-            Dim rc As System.Drawing.Rectangle
-            rc = panel1.Bounds()
-            hDevice.OnSize(rc)
+            hDevice.OnSize(panel1.Bounds)
             hDevice.Update()
         End If
         ToolStripStatusLabel_En_cours.Text = ""

@@ -124,8 +124,8 @@ Partial Public Class Form_Schema_Elec
     ''' OpenFileDialog_DWG.FileName, not just db, so that path has to point at the current drawing.
     ''' </summary>
     Public Sub Mise_a_jour_logo_suivant_path(ByVal Str_path_modele_logo As String)
-        Using dranero_Teigha_singleton As New Class_DRANERO_Teigha
-            dranero_Teigha_singleton.Save_DB(db, True, OpenFileDialog_DWG)
+        Using Class_teigha As New Class_DRANERO_Teigha
+            Class_teigha.Save_DB(db, True, OpenFileDialog_DWG)
 
         End Using
         Using Outil_Schema As New Class_Outils_Schema
@@ -321,20 +321,20 @@ Partial Public Class Form_Schema_Elec
         ' Level 0 is the root node, which zooms to the drawing extents. Level 1 nodes are folios,
         ' and their Name is passed to Afficher_bloc_Handle as the block handle.
         If e.Node.Level = 0 Then
-            Using dranero_Teigha_singleton As New Class_DRANERO_Teigha
-                dranero_Teigha_singleton.Modification_View_Extents_et_save_localisation_view(db, hDevice)
+            Using Class_teigha As New Class_DRANERO_Teigha
+                Class_teigha.Modification_View_Extents_et_save_localisation_view(db, hDevice)
             End Using
             e.Node.BackColor = Color.LightBlue
         ElseIf e.Node.Level = 1 Then
-            Dim texte_du_noeud As String
+            Dim Str_Handle_folio As String
             ' All folio nodes are reset to white first, so only the folio just opened stays
             ' highlighted.
             For i = 0 To TreeView_Folio.Nodes("Noeud_Folios").Nodes.Count - 1
                 TreeView_Folio.Nodes("Noeud_Folios").Nodes(i).BackColor = Color.White
             Next
-            texte_du_noeud = e.Node.Name
-            Using dranero_Teigha_singleton As New Class_DRANERO_Teigha
-                dranero_Teigha_singleton.Afficher_bloc_Handle(hDevice, db, panel1, texte_du_noeud)
+            Str_Handle_folio = e.Node.Name
+            Using Class_teigha As New Class_DRANERO_Teigha
+                Class_teigha.Afficher_bloc_Handle(hDevice, db, panel1, Str_Handle_folio)
             End Using
             e.Node.BackColor = Color.LightBlue
         End If

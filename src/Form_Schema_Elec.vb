@@ -30,11 +30,9 @@ Partial Public Class Form_Schema_Elec
         Maj_info_societe()
         Maj_info_affaire()
 
-        Dim ClientRct As Rectangle
-        ClientRct = Panel1.Bounds
         ' The device is resized to the panel bounds before Update, so the refreshed view fits the
         ' panel.
-        hDevice.OnSize(ClientRct)
+        hDevice.OnSize(panel1.Bounds)
         hDevice.Update()
     End Sub
 #End Region
@@ -126,7 +124,7 @@ Partial Public Class Form_Schema_Elec
 #Region "Création nouveau fichier dwg depuis modele"
     ''' <summary>
     ''' Msg_result_message is both input and output. It is set to Cancel when the target is in use
-    ''' or Teigha fails, so the caller can stop.
+    ''' or the copy fails, so the caller can stop.
     ''' </summary>
     Private Sub Creer_nouveau_fichier_dwg(ByRef Msg_result_message As MsgBoxResult)
 
@@ -164,14 +162,14 @@ Partial Public Class Form_Schema_Elec
         ' If a marking step throws, the error is swallowed and the next step still runs.
         On Error Resume Next
         Dim bornes As String
-        Dim Type_disjoncteur As String
+        Dim disjoncteur As String
         Dim element_apres_disjoncteur As String
         Dim Accessoire_disjoncteur As String
 
         ' The four flags come from column 19, rows 38 to 41. Only the exact text "Oui" enables a
         ' step, and an empty cell leaves it off.
         bornes = My_class_excel.oSheet.Cells(38, 19).Value
-        Type_disjoncteur = My_class_excel.oSheet.Cells(39, 19).Value
+        disjoncteur = My_class_excel.oSheet.Cells(39, 19).Value
         element_apres_disjoncteur = My_class_excel.oSheet.Cells(40, 19).Value
         Accessoire_disjoncteur = My_class_excel.oSheet.Cells(41, 19).Value
 
@@ -179,7 +177,7 @@ Partial Public Class Form_Schema_Elec
         If bornes = "Oui" Then
             Call Reperer_bornes()
         End If
-        If Type_disjoncteur = "Oui" Then
+        If disjoncteur = "Oui" Then
             Call Reperer_disjoncteur()
         End If
         If element_apres_disjoncteur = "Oui" Then
@@ -210,15 +208,15 @@ Partial Public Class Form_Schema_Elec
         Dim JDB_Amont_Nom_JDB As String = My_class_excel.oSheet.Cells(i - 7, 11).Value
         Dim JDB_Amont_Repere_Depart_Folio As String = My_class_excel.oSheet.Cells(i - 7, 14).Value
 
-        Dim Type_disjoncteur As String = My_class_excel.oSheet.Cells(i - 5, 1).Value
-        Dim Symbole As String = My_class_excel.oSheet.Cells(i - 5, 2).Value
+        Dim Protection As String = My_class_excel.oSheet.Cells(i - 5, 1).Value
+        Dim Type_protection As String = My_class_excel.oSheet.Cells(i - 5, 2).Value
         Dim Intensite As String = My_class_excel.oSheet.Cells(i - 5, 3).Value
         Dim Differentiel As String = My_class_excel.oSheet.Cells(i - 5, 4).Value
         Dim Type As String = My_class_excel.oSheet.Cells(i - 5, 5).Value
-        Dim Repere As String = My_class_excel.oSheet.Cells(i - 5, 6).Value
+        Dim Accessoire_protection As String = My_class_excel.oSheet.Cells(i - 5, 6).Value
         Dim AMONT_RAC As String = My_class_excel.oSheet.Cells(i - 5, 8).Value
-        Dim Element_apres_protection As String = My_class_excel.oSheet.Cells(i - 5, 17).Value
-        Dim Repere_element_apres_protection As String = My_class_excel.oSheet.Cells(i - 5, 18).Value
+        Dim Repere As String = My_class_excel.oSheet.Cells(i - 5, 17).Value
+        Dim Repere_accessoire_protection As String = My_class_excel.oSheet.Cells(i - 5, 18).Value
 
         Dim JDB_Aval_Type As String = My_class_excel.oSheet.Cells(i - 3, 1).Value
         Dim JDB_Aval_Symbole_JDB As String = My_class_excel.oSheet.Cells(i - 3, 2).Value
@@ -247,14 +245,14 @@ Partial Public Class Form_Schema_Elec
         My_insertion_jdb.TextBox_JDB_Aval_Nom_JDB.Text = JDB_Aval_Nom_JDB
         My_insertion_jdb.TextBox_JDB_Aval_Repere_Depart_Folio.Text = JDB_Aval_Repere_Depart_Folio
 
-        My_insertion_jdb.DataGridView_Protection("TYPE_PROTECTION", 0).Value = Symbole
-        My_insertion_jdb.DataGridView_Protection("PROTECTION", 0).Value = Type_disjoncteur
-        My_insertion_jdb.DataGridView_Protection("REPERE", 0).Value = Element_apres_protection
+        My_insertion_jdb.DataGridView_Protection("TYPE_PROTECTION", 0).Value = Type_protection
+        My_insertion_jdb.DataGridView_Protection("PROTECTION", 0).Value = Protection
+        My_insertion_jdb.DataGridView_Protection("REPERE", 0).Value = Repere
         My_insertion_jdb.DataGridView_Protection("INTENSITE", 0).Value = Intensite
         My_insertion_jdb.DataGridView_Protection("DIFFERENTIEL", 0).Value = Differentiel
         My_insertion_jdb.DataGridView_Protection("TYPE", 0).Value = Type
-        My_insertion_jdb.DataGridView_Protection("ACCESSOIRE_PROTECTION", 0).Value = Repere
-        My_insertion_jdb.DataGridView_Protection("REPERE_ACCESSOIRE_PROTECTION", 0).Value = Repere_element_apres_protection
+        My_insertion_jdb.DataGridView_Protection("ACCESSOIRE_PROTECTION", 0).Value = Accessoire_protection
+        My_insertion_jdb.DataGridView_Protection("REPERE_ACCESSOIRE_PROTECTION", 0).Value = Repere_accessoire_protection
         My_insertion_jdb.DataGridView_Protection("AMONT_RAC", 0).Value = AMONT_RAC
 
         Dim Class_save_read As New Class_Read_Save_Schema
