@@ -3,7 +3,7 @@ Imports System.Xml.Linq
 Imports ZenneLin
 
 ''' <summary>
-''' J14, title blocks: the job, company, revision and short-circuit buttons write their fields
+''' Title blocks: the job, company, revision and short-circuit buttons write their fields
 ''' into the title blocks of every folio, read back on opening; the logo is resized beside the
 ''' drawing to the title block's image.
 ''' </summary>

@@ -2,8 +2,8 @@ Imports Teigha.DatabaseServices
 Imports ZenneLin
 
 ''' <summary>
-''' J18 checks, J19 layout-plan import, J20 cable-label export, J22 help and quit, J23 the other
-''' commands of the toolbars and menus.
+''' Checks, layout-plan import, cable-label export, help and quit, and the other commands of the
+''' toolbars and menus.
 ''' </summary>
 <TestFixture>
 Public Class Test_Commandes
@@ -52,7 +52,7 @@ Public Class Test_Commandes
         Fenetre.My_Form_Import_depuis_plan.Hide()
     End Sub
 
-    '================================ J18 =================================
+    '=============================== Checks ===============================
 
     <Test>
     Public Sub Verifier_le_type_de_protection_contre_le_commentaire()
@@ -89,7 +89,7 @@ Public Class Test_Commandes
         Cliquer("ToolStripMenuItem_Descrption_Type_Verif_Click")
     End Sub
 
-    '================================ J19 =================================
+    '========================== Layout-plan import ==========================
 
     <Test>
     Public Sub Importer_les_cables_du_plan_d_implantations()
@@ -171,7 +171,7 @@ Public Class Test_Commandes
         Assert.AreEqual(0, Reponses_restantes)
     End Sub
 
-    '================================ J20 =================================
+    '========================== Cable-label export ==========================
 
     <Test>
     Public Sub Exporter_les_reperes_de_cables_dans_leur_dessin()
@@ -201,7 +201,7 @@ Public Class Test_Commandes
         Assert.AreEqual(Str_Schema_avant, File.ReadAllText(Str_Schema))
     End Sub
 
-    '================================ J22 =================================
+    '============================ Help and quit ============================
 
     <Test>
     Public Sub Aide_tutoriels_et_quitter()
@@ -215,8 +215,9 @@ Public Class Test_Commandes
             Appeler(Bouton, "OnClick", EventArgs.Empty)
         Next
 
-        ' Quit asks to save a modified drawing; Cancel keeps the window open.
-        Dim Handle = Fenetre.Handle
+        ' Quit asks to save a modified drawing; Cancel keeps the window open. The window exists, as
+        ' in the program, so that closing it runs its closing events.
+        Dim Fenetre_creee As IntPtr = Fenetre.Handle
         Fenetre.Bool_modification_du_dwg = True
         Repondre("Cancel")
         Cliquer("QuitterToolStripMenuItem_Click")
@@ -225,7 +226,7 @@ Public Class Test_Commandes
         Fenetre.Bool_modification_du_dwg = False
     End Sub
 
-    '================================ J23 =================================
+    '============================ Other commands ============================
 
     <Test>
     Public Sub Ouvrir_depuis_la_vue_puis_page_de_garde_et_bloc_d_un_dwg()

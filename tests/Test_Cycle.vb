@@ -6,7 +6,7 @@ Imports Teigha.GraphicsSystem
 Imports ZenneLin
 
 ''' <summary>
-''' The life of a drawing in the main window (jobs J3 to J8): new, open, save, save as, the save
+''' The life of a drawing in the main window: new, open, save, save as, the save
 ''' prompt, close, print to PDF, layouts per folio and moving about the drawing.
 ''' </summary>
 <TestFixture>
@@ -111,7 +111,7 @@ Public Class Test_Cycle
     End Function
 
     <Test>
-    Public Sub J3_Nouveau_schema_depuis_le_modele()
+    Public Sub Nouveau_schema_depuis_le_modele()
         Dim My_Fichier_Ini As New Class_Fichier_Ini
         Dim Str_Societe As String = My_Fichier_Ini.Function_Read_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM")
         My_Fichier_Ini.Function_Write_Valeur_Fichier_INI_XML("SOCIETE", "INFO-SOCIETE-NOM", "Elec Test")
@@ -151,7 +151,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J4_Ouvrir_lit_arbre_grille_et_cartouche()
+    Public Sub Ouvrir_lit_arbre_grille_et_cartouche()
         Ouvrir(Dessin("Ouvrir.dwg", "Presentation1"))
         Dim Forme = Fenetre()
         Assert.AreEqual("DRANERO-BrasaNix - " & Path.Combine(Str_Dossier, "Ouvrir.dwg"), Forme.Text)
@@ -165,7 +165,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J5_Enregistrer_puis_enregistrer_sous()
+    Public Sub Enregistrer_puis_enregistrer_sous()
         Dim Str_Path As String = Dessin("Enregistrer.dwg", "Presentation1")
         Ouvrir(Str_Path)
         Dim Forme = Fenetre()
@@ -190,7 +190,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J5_Enregistrer_sous_annule_garde_le_nom_et_la_modification()
+    Public Sub Enregistrer_sous_annule_garde_le_nom_et_la_modification()
         Dim Str_Path As String = Dessin("Garde.dwg", "Presentation1")
         Ouvrir(Str_Path)
         Dim Forme = Fenetre()
@@ -206,7 +206,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J5_Proposition_d_enregistrement_annuler_garde_oui_enregistre()
+    Public Sub Proposition_d_enregistrement_annuler_garde_oui_enregistre()
         Dim Str_Path As String = Dessin("Proposer.dwg", "Presentation1")
         Ouvrir(Str_Path)
         Dim Forme = Fenetre()
@@ -235,7 +235,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J5_Quitter_quand_l_enregistrement_echoue_garde_la_fenetre()
+    Public Sub Quitter_quand_l_enregistrement_echoue_garde_la_fenetre()
         Dim Str_Path As String = Dessin("Echec.dwg", "Presentation1")
         Ouvrir(Str_Path)
         Dim Forme = Fenetre()
@@ -253,7 +253,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J6_Fermer_le_dessin_montre_le_dessin_vide()
+    Public Sub Fermer_le_dessin_montre_le_dessin_vide()
         Ouvrir(Dessin("Fermer.dwg", "Presentation1"))
         Dim Forme = Fenetre()
 
@@ -269,7 +269,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J7_Imprimer_chaque_presentation_de_folio_dans_un_PDF()
+    Public Sub Imprimer_chaque_presentation_de_folio_dans_un_PDF()
         Ouvrir(Dessin("Imprimer.dwg", "Folio 0", "Folio 1"))
         Dim Str_PDF As String = Path.Combine(Str_Dossier, "Imprimer.pdf")
 
@@ -283,7 +283,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J8_Une_presentation_par_folio_et_changement_de_presentation()
+    Public Sub Une_presentation_par_folio_et_changement_de_presentation()
         Dim Str_Path As String = Dessin("Presentations.dwg", "Presentation1")
         Ouvrir(Str_Path)
         Dim Forme = Fenetre()
@@ -319,7 +319,7 @@ Public Class Test_Cycle
     End Sub
 
     <Test>
-    Public Sub J8_Voir_un_folio_un_bloc_deplacer_et_zoomer()
+    Public Sub Voir_un_folio_un_bloc_deplacer_et_zoomer()
         Ouvrir(Dessin("Vues.dwg", "Presentation1"))
         Dim Forme = Fenetre()
 

@@ -7,7 +7,7 @@ Imports System.Threading
 Imports ZenneLin
 
 ''' <summary>
-''' The start of the program (J1, J2) and its settings (J21): first use, the login refused by the
+''' The start of the program and its settings: first use, the login refused by the
 ''' editor's server, the feedback sent on close, the schematic settings form and the language.
 ''' The server stand-in (stubs/Serveur) runs on a free port for the whole fixture; the tests that
 ''' start the program from its beginning each get a fresh user folder, pointed at that port. No
@@ -85,7 +85,7 @@ Public Class Test_Demarrage
     End Function
 
     <Test>
-    Public Sub J1_Premiere_utilisation_licence_acceptee_et_configuration()
+    Public Sub Premiere_utilisation_licence_acceptee_et_configuration()
         Dossier_utilisateur_neuf()
         Dim Forme As New Form_Schema_Elec
         Repondre("J'accepte",
@@ -126,7 +126,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J1_Licence_refusee_ferme_le_programme()
+    Public Sub Licence_refusee_ferme_le_programme()
         Dossier_utilisateur_neuf()
         Dim Forme As New Form_Schema_Elec
         ' The two answers after the refusal would close a configuration dialog or a login shown by mistake.
@@ -139,7 +139,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J1_Connexion_refusee_par_le_serveur()
+    Public Sub Connexion_refusee_par_le_serveur()
         Utilisation_suivante(Int_Port)
         Assert.AreEqual(Class_Validation.Etat_Licence.Key_Bloqué, New Class_Validation().Verification_Logiciel("jean@acme.fr", "ABC-123"))
 
@@ -173,7 +173,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J2_Avis_envoye_au_serveur_a_la_fermeture()
+    Public Sub Avis_envoye_au_serveur_a_la_fermeture()
         Utilisation_suivante(Int_Port)
         Dim Int_Lignes As Integer = Lignes_avis().Length
         Dim Forme As New Form_Schema_Elec
@@ -188,7 +188,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J2_Reponse_vide_ou_serveur_arrete()
+    Public Sub Reponse_vide_ou_serveur_arrete()
         ' An empty answer sends nothing.
         Utilisation_suivante(Int_Port)
         Dim Int_Lignes As Integer = Lignes_avis().Length
@@ -208,7 +208,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J21_Parametres_du_schema_autre_modele()
+    Public Sub Parametres_du_schema_autre_modele()
         Dim Parametres As Form_Parametre_Schema = Fenetre().My_Form_Parametre
         Try
             Cliquer("SchémaElectriqueToolStripMenuItem_Click")
@@ -252,7 +252,7 @@ Public Class Test_Demarrage
     End Sub
 
     <Test>
-    Public Sub J21_Langue_enregistree_et_appliquee_au_demarrage()
+    Public Sub Langue_enregistree_et_appliquee_au_demarrage()
         Dim Langues As New List(Of String)
         Repondre(New Action(Of Form)(Sub(F)
                                          Dim Choix = DirectCast(F, SelectLanguage)

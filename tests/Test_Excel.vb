@@ -4,9 +4,8 @@ Imports ClosedXML.Excel
 Imports ZenneLin
 
 ''' <summary>
-''' The Excel jobs: a schematic from a workbook (J15), the cable book and the calculation note
-''' (J16), the cable book out and back and cables from a workbook (J17), and the refusals they
-''' rest on. The workbooks are written through the program and read back here as .xlsx files.
+''' The Excel commands: a schematic from a workbook, the cable book and the calculation note, the
+''' cable book out and back and cables from a workbook, and the refusals they rest on. The workbooks are written through the program and read back here as .xlsx files.
 ''' </summary>
 <TestFixture>
 Public Class Test_Excel
@@ -34,7 +33,7 @@ Public Class Test_Excel
     End Sub
 
     <Test>
-    Public Sub J15_Schema_depuis_un_classeur_Excel()
+    Public Sub Schema_depuis_un_classeur_Excel()
         Dim Forme = Fenetre()
         Forme.Bool_modification_du_dwg = False
         ' No logo in the settings, as by default.
@@ -137,7 +136,7 @@ Public Class Test_Excel
     End Sub
 
     <Test>
-    Public Sub J16_Carnet_de_cables_et_note_de_calcul_depuis_la_grille()
+    Public Sub Carnet_de_cables_et_note_de_calcul_depuis_la_grille()
         Dim Forme = Fenetre()
         Ouvrir_dessin_avec_affaire()
         Remplir_grille()
@@ -195,7 +194,7 @@ Public Class Test_Excel
     End Sub
 
     <Test>
-    Public Sub J17_Carnet_exporte_modifie_reimporte_puis_cables_depuis_Excel()
+    Public Sub Carnet_exporte_modifie_reimporte_puis_cables_depuis_Excel()
         Dim Forme = Fenetre()
         Remplir_grille()
         Dim G = Forme.DataGridView_Départs

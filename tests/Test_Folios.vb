@@ -75,7 +75,7 @@ Friend Module Schemas_Tests
 
 End Module
 
-''' <summary>J12: the folio commands of the folio tab.</summary>
+''' <summary>The folio commands of the folio tab.</summary>
 <TestFixture>
 Public Class Test_Folios
 

@@ -3,8 +3,8 @@ Imports ZenneLin
 
 ''' <summary>
 ''' The départ grid and the revision grid: what their editing commands do, in the grid and, for
-''' the départ grid, in the saved drawing (jobs J9, J10 and J11), then the rules of the grid tools
-''' that these jobs rest on.
+''' the départ grid, in the saved drawing, then the rules of the grid tools that these commands
+''' rest on.
 ''' </summary>
 <TestFixture>
 Public Class Test_Grille
@@ -64,7 +64,7 @@ Public Class Test_Grille
     End Function
 
     <Test>
-    Public Sub J9_Modifier_un_depart_change_le_dessin()
+    Public Sub Modifier_un_depart_change_le_dessin()
         Ouvrir_schema_deux_folios()
         ' The départs' references, which the grid does not show, are kept through a save.
         Dim Xml = XDocument.Load(Str_Schema)
@@ -117,7 +117,7 @@ Public Class Test_Grille
     End Sub
 
     <Test>
-    Public Sub J10_Jeux_de_barres_lus_modifies_copies()
+    Public Sub Jeux_de_barres_lus_modifies_copies()
         Ouvrir_schema_deux_folios()
         Dialogue_JDB(1, Sub(F)
                             F.ComboBox_JDB_Amont_Type.Text = "Tri"
@@ -180,7 +180,7 @@ Public Class Test_Grille
     End Sub
 
     <Test>
-    Public Sub J11_Outils_des_grilles()
+    Public Sub Outils_des_grilles()
         Ouvrir_schema_deux_folios()
         Dim G = Fenetre.DataGridView_Départs
         Dim r = Rangee(1, 1)

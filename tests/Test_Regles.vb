@@ -1,7 +1,7 @@
 Imports ZenneLin
 
 ''' <summary>
-''' The naming and mapping rules that every job of the départ grid rests on: the block names built
+''' The naming and mapping rules that the départ grid's commands rest on: the block names built
 ''' from the grid's choices, and the protection type read from a comment.
 ''' </summary>
 <TestFixture>

@@ -42,7 +42,8 @@ Public Module Schemas_de_test
     ''' <summary>
     ''' A copy of a schematic made once from the model: cover page, folio 1 and folio 2 with 9
     ''' départs each, then a contents folio and a cable-book folio. Two départs of each folio
-    ''' carry a protection, an element after it, an accessory and terminals; folio 2 has a busbar.
+    ''' carry a protection, an element after it and terminals, and one of them a Bobine MX
+    ''' accessory; folio 2 has a busbar.
     ''' </summary>
     Public Function Schema_deux_folios() As String
         If Str_Schema_deux_folios = "" Then
@@ -131,7 +132,7 @@ Public Module Schemas_de_test
 End Module
 
 ''' <summary>
-''' J13, numbering: the Repérer tab writes marks, folio numbers, count, names, the contents page
+''' Numbering: the Repérer tab writes marks, folio numbers, count, names, the contents page
 ''' and the cable book into the drawing; its options and previews.
 ''' </summary>
 <TestFixture>

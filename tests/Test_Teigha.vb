@@ -17,7 +17,7 @@ Public Class Test_Teigha
         Return Str_Handle
     End Function
 
-    ''' <summary>Handle -> "name|tag=text|…" of every block of model space.</summary>
+    ''' <summary>Handle -> "name@X|tag=text|…" of every block of model space.</summary>
     Private Shared Function Contenu(db As Database) As Dictionary(Of String, String)
         Dim Blocs As New Dictionary(Of String, String)
         Using Tr As Transaction = db.TransactionManager.StartTransaction()
