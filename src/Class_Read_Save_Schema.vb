@@ -305,16 +305,16 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_PROTECTION_Read_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         ' Any entity that throws while being opened or read is skipped, and the
                         ' scan goes on with the next one.
                         Try
                             ' The last argument forces objects on locked layers to open, so blocks
                             ' on locked layers are still found. Erased objects are not opened.
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     ' Only the exact type name BlockReference is kept. Types
@@ -334,7 +334,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -372,7 +372,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
@@ -440,15 +440,15 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' Str_Handle. The multi-line fields are split back into their numbered attributes.
     ''' </summary>
     Sub Bloc_Depart_Save_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
                             ' Every entity in model space is opened for write during the search,
                             ' not only the matching block. The forced open lets this succeed on
                             ' locked layers too.
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -465,7 +465,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -543,7 +543,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -551,13 +551,13 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' cell with " # " between the parts.
     ''' </summary>
     Private Sub Bloc_Depart_Read_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String) 'lit les valeurs (y compris le contenu dynamique, n'a pas été traité et il faut le traiter séparemment)
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
 
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -574,7 +574,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -675,7 +675,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -684,13 +684,13 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_APRES_PROTECTION_Read_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     Dim Bool_Repere_Trouve As Boolean = False
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -707,7 +707,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -741,7 +741,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -750,13 +750,13 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_RACCORDEMENT_Read_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     Dim Bool_Repere_Trouve As Boolean = False
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -773,7 +773,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -802,7 +802,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -811,12 +811,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_ELEMENT_SUR_JDB_Read_Attribut(ByVal db As Database, ByRef Str_Repere As String, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -832,7 +832,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -859,7 +859,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -869,12 +869,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_JDB_Read_Attribut(ByVal db As Database, ByRef Str_Repere_Gauche As String, ByRef Str_Repere_Droit As String, ByRef Str_Nom_JDB As String, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -891,7 +891,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -922,7 +922,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -931,12 +931,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Private Sub Bloc_ACCESSOIRE_PROTECTION_Read_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'recupere les attributs du bloc à partir du handle
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -953,7 +953,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -980,7 +980,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -1037,13 +1037,13 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
         Création_datagridview_liste_bloc.Columns.Add("Column_Nom", "Column_Nom")
         Création_datagridview_liste_bloc.Columns.Add("Column_Equivalence", "Column_Equivalence")
 
-        Using ThisDwg As Transaction = database.TransactionManager.StartTransaction() 'lancement transaction
+        Using acTrans As Transaction = database.TransactionManager.StartTransaction() 'lancement transaction
 
             Using acBlkTbl As BlockTable = database.BlockTableId.GetObject(OpenMode.ForRead)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForRead, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForRead, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1062,7 +1062,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                             Str_Nom_vrai_Bloc = objBlRef.Name
                                         Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                             Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                             End Using
                                         End If
                                         Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForRead, False, True)
@@ -1090,7 +1090,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
 
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
         'tri datagridview
         Dim MyClass_outils As New Class_Outils
@@ -1105,12 +1105,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Public Sub Bloc_JDB_Save_Attribut(ByVal db As Database, ByVal Str_Repere_Gauche As String, ByVal Str_Nom_JDB As String, ByVal Str_Repere_Droit As String, ByVal Str_Handle As String)
         'écrint attributs pour un JDB
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1127,7 +1127,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1158,7 +1158,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
     ''' <summary>
@@ -1167,12 +1167,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Public Sub Bloc_JDB_Element_Apres_Protection_JDB_Save_Attribut(ByVal db As Database, ByVal Str_Repere As String, ByVal Str_Handle As String)
         'écrint attributs pour un element sur post protection JDB si c'est un elemtn sur JDB apres protection
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1189,7 +1189,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1216,7 +1216,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
@@ -1225,12 +1225,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' block with handle Str_Handle.
     ''' </summary>
     Public Sub Bloc_PROTECTION_Save_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1247,7 +1247,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1281,7 +1281,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
@@ -1291,12 +1291,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Public Sub Bloc_RACCORDEMENT_Save_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'écrit attributs pour un bloc de raccordement
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1313,7 +1313,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1340,7 +1340,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
@@ -1350,12 +1350,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' </summary>
     Public Sub Bloc_APRES_PROT_Save_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
         'écrit attributs pour un bloc apres protection
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1372,7 +1372,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1399,7 +1399,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
@@ -1408,12 +1408,12 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
     ''' attribute.
     ''' </summary>
     Public Sub Bloc_ACCESSOIRE_PROTECTION_Save_Attribut(ByVal db As Database, ByRef DataGridView_Departs As DataGridView, ByVal Int_Row As Integer, ByVal Str_Handle As String)
-        Using ThisDwg As Transaction = db.TransactionManager.StartTransaction
+        Using acTrans As Transaction = db.TransactionManager.StartTransaction
             Using acBlkTbl As BlockTable = db.BlockTableId.GetObject(OpenMode.ForWrite)
-                Using acblkTblRec As BlockTableRecord = ThisDwg.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
+                Using acblkTblRec As BlockTableRecord = acTrans.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForWrite)
                     For Each objID As ObjectId In acblkTblRec
                         Try
-                            Using acEnt As DBObject = ThisDwg.GetObject(objID, OpenMode.ForWrite, False, True)
+                            Using acEnt As DBObject = acTrans.GetObject(objID, OpenMode.ForWrite, False, True)
                                 Dim Str_Type_objet As String = ""
                                 Try
                                     Str_Type_objet = acEnt.GetType.Name
@@ -1430,7 +1430,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                                                 Str_Nom_vrai_Bloc = objBlRef.Name
                                             Else 'GET TRUENAME DE BLOC SI DYNAMIQUE
                                                 Using MyClass_BD_Teigha As New Class_DRANERO_Teigha
-                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(ThisDwg, objBlRef)
+                                                    Str_Nom_vrai_Bloc = MyClass_BD_Teigha.Str_True_Name_Bloc_Dynamique(acTrans, objBlRef)
                                                 End Using
                                             End If
                                             Using ObjBlRef2 As BlockReference = objID.GetObject(OpenMode.ForWrite, False, True)
@@ -1457,7 +1457,7 @@ Public Class Class_Read_Save_Schema : Implements IDisposable
                     Next
                 End Using
             End Using
-            ThisDwg.Commit()
+            acTrans.Commit()
         End Using
     End Sub
 
